@@ -1,0 +1,56 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label23 As Label
+    Friend WithEvents Button6 As Button
+    Friend WithEvents TextBox8 As TextBox
+    Friend WithEvents Button7 As Button
+    Friend WithEvents CheckBox1 As CheckBox
+    Friend WithEvents Label25 As Label
+    Friend WithEvents Label24 As Label
+    Friend WithEvents ContextMenuStrip1 As ContextMenuStrip
+    Friend WithEvents DeleteToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CheckBox3 As CheckBox
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents ListBox17 As ListBox
+    Friend WithEvents Label27 As Label
+    Friend WithEvents Label28 As Label
+    Friend WithEvents TextBox9 As TextBox
+    Friend WithEvents HelpToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CheckForUpdateToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents HomePageToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents marker_ As Label
+    Friend WithEvents ListBox5 As ListBox
+    Friend WithEvents Button8 As Button
+    Friend WithEvents Button14 As Button
+    Friend WithEvents Button13 As Button
+    Friend WithEvents ListBox6 As ListBox
+    Friend WithEvents Button4 As Button
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents Button15 As Button
+    Friend WithEvents ListBox2 As ListBox
+    Friend WithEvents LogsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripMenuItem
+    Friend WithEvents Button16 As Button
+    Friend WithEvents Button17 As Button
+    Friend WithEvents PictureBox5 As PictureBox
+    Friend WithEvents PictureBox6 As PictureBox
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents Panel4 As Panel
+    Friend WithEvents Button18 As Button
+    Friend WithEvents Button19 As Button
+    Friend WithEvents Button20 As Button
+    Friend WithEvents SearchProfileToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents ExitToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents Panel5 As Panel
+    Friend WithEvents CheckBox7 As CheckBox
+    Friend WithEvents CheckBox5 As CheckBox
+    Friend WithEvents CheckBox2 As CheckBox
+    Friend WithEvents CheckBox9 As CheckBox
+    Friend WithEvents CheckBox8 As CheckBox
+    Friend WithEvents CouatlConfigToolStripMenuItem As ToolStripMenuItem
+End Class

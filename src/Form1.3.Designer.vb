@@ -1,0 +1,54 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CheckBox10 As CheckBox
+    Friend WithEvents TextBox7 As TextBox
+    Friend WithEvents PictureBox7 As PictureBox
+    Friend WithEvents Button24 As Button
+    Friend WithEvents CheckBox14 As CheckBox
+    Friend WithEvents TextBox10 As TextBox
+    Friend WithEvents Button25 As Button
+    Friend WithEvents RadioButton3 As RadioButton
+    Friend WithEvents RadioButton2 As RadioButton
+    Friend WithEvents RadioButton1 As RadioButton
+    Friend WithEvents CopyWalkersToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PasteWalkersToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents WalkersToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem12 As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem13 As ToolStripMenuItem
+    Friend WithEvents LeftPushbackToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents RightPushbackToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PictureBox8 As PictureBox
+    Friend WithEvents PictureBox11 As PictureBox
+    Friend WithEvents PictureBox10 As PictureBox
+    Friend WithEvents PictureBox9 As PictureBox
+    Friend WithEvents Button10 As Button
+    Friend WithEvents GSXLatestUpdateInfoToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TextBox11 As TextBox
+    Friend WithEvents Button11 As Button
+    Friend WithEvents ToolStripMenuItem14 As ToolStripMenuItem
+    Friend WithEvents Button21 As Button
+    Friend WithEvents Button2 As Button
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents Panel6 As Panel
+    Friend WithEvents Label9 As Label
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents ErrorLogToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Panel7 As Panel
+    Friend WithEvents TextBox6 As TextBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents Button1 As Button
+    Friend WithEvents Button9 As Button
+    Friend WithEvents TextBox1 As TextBox
+    Friend WithEvents Button22 As Button
+    Friend WithEvents CheckBox4 As CheckBox
+    Friend WithEvents ListBox13 As ListBox
+    Friend WithEvents Label20 As Label
+    Friend WithEvents TextBox13 As TextBox
+    Friend WithEvents Label26 As Label
+    Friend WithEvents Button23 As Button
+    Friend WithEvents CheckBox12 As CheckBox
+    Friend WithEvents CheckBox11 As CheckBox
+    Friend WithEvents ToolStripMenuItem15 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As ToolStripSeparator
+End Class
