@@ -291,7 +291,7 @@ L0:
                     route.Stroke = New Pen(Color.Yellow, 2)
                 End If
                 Paxdeboard.Routes.Add(route)
-                bmp = New Bitmap(Application.StartupPath & "\system\imgs\cnt1.png")
+                bmp = New Bitmap(Replace(Application.StartupPath & "\system\imgs\cnt1.png", "\", IO.Path.DirectorySeparatorChar))
                 idx = 0
                 For Each pt As PointLatLng In points
                     Dim newPt As New PointLatLng(pt.Lat, pt.Lng)
@@ -351,7 +351,7 @@ L0:
                 route.Stroke = New Pen(Color.PaleTurquoise, 2)
             End If
             Paxoverlay.Routes.Add(route)
-            bmp = New Bitmap(Application.StartupPath & "\system\imgs\cnt0.png")
+            bmp = New Bitmap(Replace(Application.StartupPath & "\system\imgs\cnt0.png", "\", IO.Path.DirectorySeparatorChar))
             idx = 0
             For Each pt As PointLatLng In points
                 Dim newPt As New PointLatLng(pt.Lat, pt.Lng)
@@ -398,15 +398,15 @@ L0:
             route = New GMapRoute(points, "walker_route")
             route.Stroke = New Pen(Color.Purple, 4)
             Wlkoverlay.Routes.Add(route)
-            bmp = New Bitmap(Application.StartupPath & "\system\imgs\cnt2.png")
+            bmp = New Bitmap(Replace(Application.StartupPath & "\system\imgs\cnt2.png", "\", IO.Path.DirectorySeparatorChar))
             idx = 0
             For Each pt As PointLatLng In points
                 Dim newPt As New PointLatLng(pt.Lat, pt.Lng)
                 ' The first walker point uses a separate start icon.
                 If idx = 0 Then
-                    bmp = New Bitmap(Application.StartupPath & "\system\imgs\cnt2st.png")
+                    bmp = New Bitmap(Replace(Application.StartupPath & "\system\imgs\cnt2st.png", "\", IO.Path.DirectorySeparatorChar))
                 Else
-                    bmp = New Bitmap(Application.StartupPath & "\system\imgs\cnt2.png")
+                    bmp = New Bitmap(Replace(Application.StartupPath & "\system\imgs\cnt2.png", "\", IO.Path.DirectorySeparatorChar))
                 End If
                 Dim marker As New GMarkerGoogle(newPt, bmp)
                 marker.Offset = New Point(-bmp.Width \ 3, -bmp.Height \ 3)

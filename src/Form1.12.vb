@@ -53,7 +53,7 @@ Partial Public Class Form1
                     hv = dec_(s8(0))
                     bv = dec_(s8(1))
                     If CheckBox15.Checked = True Then
-                        Dim gr As GeoResult
+                        Dim gr As Module2.GeoResult
                         gr = DistanceAndBearing(hv, bv, lat, lng)
                         s4 += "(" & nocom(lat) & "," & nocom(lng) & "," & nocoms(gr.BearingDegrees) & ",False)"
                     Else
@@ -68,7 +68,7 @@ Partial Public Class Form1
                     hv = dec_(s7(0))
                     bv = dec_(s7(1))
                     If CheckBox15.Checked = True Then
-                        Dim gr As GeoResult
+                        Dim gr As Module2.GeoResult
                         gr = DistanceAndBearing(lat, lng, hv, bv)
                         s4 += "(" & s7(0) & "," & s7(1) & "," & nocoms(gr.BearingDegrees) & ",False)"
                     Else

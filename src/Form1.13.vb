@@ -484,7 +484,7 @@ Partial Public Class Form1
                     End If
                 End If
 
-                Dim myplaneimage As Image = Image.FromFile(mystop)
+                Dim myplaneimage As Image = Image.FromFile(Replace(mystop, "\", IO.Path.DirectorySeparatorChar))
                 ' The canvas is 1.5 times the icon size, and the rotation is about the icon's own
                 ' centre. Example: a 32×32 icon gets a 48×48 canvas and turns about (16,16).
                 Dim myplaneresizedBitmap As Bitmap = New Bitmap(CInt(myplaneimage.Width * 1.5), CInt(myplaneimage.Height * 1.5))

@@ -445,7 +445,7 @@ are:
             End If
             list_pos.Add(Tuple.Create(ove0, ove1, ove2))
 
-            Dim originalImage As Image = Image.FromFile(img1)
+            Dim originalImage As Image = Image.FromFile(Replace(img1, "\", IO.Path.DirectorySeparatorChar))
 
             ' Calculate the new dimensions
             Dim newWidth As Integer = originalImage.Width * 1.5

@@ -132,7 +132,7 @@ Partial Public Class Form1
         If InStr(marker_.Text, "jetw") > 0 Then File = Application.StartupPath & "\system\imgs\jtw.png"
         If File = "" Then File = Application.StartupPath & "\system\imgs\arw.png"
 
-        Dim orgImg As Image = Image.FromFile(File)
+        Dim orgImg As Image = Image.FromFile(Replace(File, "\", IO.Path.DirectorySeparatorChar))
         ' The canvas is 1.5 times the source so the rotated image has room, e.g. a 32x32 source is
         ' drawn on 48x48.
         Dim newImg As New Bitmap(CInt(orgImg.Width * 1.5), CInt(orgImg.Height * 1.5))

@@ -294,7 +294,7 @@ Partial Public Class Form1
                 Continue For
             End If
 
-            Dim image1 As Image = Drawing.Image.FromFile(zz)
+            Dim image1 As Image = Drawing.Image.FromFile(Replace(zz, "\", IO.Path.DirectorySeparatorChar))
             ' The canvas is 1.5 times the icon so that rotated corners are less likely to be
             ' clipped.
             Dim bmp As New Bitmap(CInt(image1.Width * 1.5), CInt(image1.Height * 1.5))

@@ -206,7 +206,7 @@ r1:
 
         pngf = Application.StartupPath & "\system\imgs\" & lwidth & "s.png"
         Dim b As Bitmap
-        PictureBox6.Image = Bitmap.FromFile(pngf)
+        PictureBox6.Image = Bitmap.FromFile(Replace(pngf, "\", IO.Path.DirectorySeparatorChar))
 
 
         Dim od = Split(dat, "this_")
@@ -220,7 +220,7 @@ r1:
         s1 = New String("*", lwidth)
 
         pngf = Application.StartupPath & "\system\imgs\" & lwidth & "s.png"
-        PictureBox5.Image = Bitmap.FromFile(pngf)
+        PictureBox5.Image = Bitmap.FromFile(Replace(pngf, "\", IO.Path.DirectorySeparatorChar))
         ' This is a bubble sort, descending by score. indcs is swapped in step with scre, so
         ' indcs(i) always names the entry whose score is scre(i), and the listing below relies on
         ' that pairing.
