@@ -49,6 +49,7 @@ Namespace GMap.NET.WindowsForms
         Private dragCenter As PointF
         Private dragging As Boolean
         Private moved As Boolean
+        Private pressedMarker As Boolean
         Private overMarker As GMapMarker
         Private ReadOnly proj As New PureProjection
 
@@ -130,7 +131,6 @@ Namespace GMap.NET.WindowsForms
                 For Each m As GMapMarker In o.Markers.ToArray()
                     If Not m.IsVisible Then Continue For
                     Dim lp As Point = FromLatLngToLocal(m.Position)
-                    m.LocalPosition = New Point(lp.X + m.Offset.X, lp.Y + m.Offset.Y)
                     m.OnRender(g)
                     If m.ToolTipText <> "" AndAlso (m.ToolTipMode = MarkerTooltipMode.Always OrElse (m.ToolTipMode = MarkerTooltipMode.OnMouseOver AndAlso m Is overMarker)) Then
                         g.DrawString(m.ToolTipText, Font, Brushes.Black, lp.X + 10, lp.Y - 8)
@@ -156,6 +156,7 @@ Namespace GMap.NET.WindowsForms
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             MyBase.OnMouseDown(e)
             moved = False
+            pressedMarker = MarkerAt(e.Location) IsNot Nothing
             If e.Button = DragButton AndAlso CanDragMap Then
                 dragging = True
                 dragStart = e.Location
@@ -183,7 +184,8 @@ Namespace GMap.NET.WindowsForms
             Dim m As GMapMarker = MarkerAt(e.Location)
             If m IsNot Nothing Then
                 RaiseEvent OnMarkerClick(m, e)
-            Else
+            ElseIf Not pressedMarker Then
+                ' A press that began on a marker (one dragged away, say) is no click on the map.
                 RaiseEvent OnMapClick(FromLocalToLatLng(e.X, e.Y), e)
             End If
         End Sub
@@ -278,8 +280,18 @@ Namespace GMap.NET.WindowsForms
         Public Property Offset As Point
         Public Property IsVisible As Boolean = True
         Public Property Overlay As GMapOverlay
-        ''' <summary>Top-left corner on the control, set before each render.</summary>
+        Private _local As Point
+        ''' <summary>Top-left corner on the control: Position plus Offset while its overlay is on a map.</summary>
         Public Property LocalPosition As Point
+            Get
+                If Overlay Is Nothing OrElse Overlay.Control Is Nothing Then Return _local
+                Dim lp As Point = Overlay.Control.FromLatLngToLocal(Position)
+                Return New Point(lp.X + Offset.X, lp.Y + Offset.Y)
+            End Get
+            Set(value As Point)
+                _local = value
+            End Set
+        End Property
         Protected Sub New(p As PointLatLng)
             Position = p
         End Sub
