@@ -407,13 +407,13 @@ v:      MsgBox(ErrorToString())
         curdir = pthgsx
         ListBox3.Items.Clear()
 
-        get_folder("", True)
         ' mapid starts at 2 before loaddat. A 0 after loading becomes 1.
         curgap = -1 : mapid = 2
         loaddat()
         curvers = "3.56"
         If mapid = 0 Then mapid = 1
         If Directory.Exists(pthgsx) = 0 Then pthgsx = "c:\Users\" & Environment.UserName & "\AppData\Roaming\Virtuali\gsx\MSFS"
+        get_folder("", True)
         ldatstart = True
         cap(curf)
         Dim sts As String = ""

@@ -26,7 +26,7 @@ Public Module Ui
         ' Answers what the start shows (the missing default folder, the backup notice) until it is idle.
         Dim d As Form = Modal(3000)
         While d IsNot Nothing
-            Dim ck = d.Controls.OfType(Of CheckBox).FirstOrDefault()
+            Dim ck = All(d).OfType(Of CheckBox).FirstOrDefault()
             If ck IsNot Nothing Then d.Invoke(Sub() ck.Checked = True)
             StartTexts.Add(Answer(""))
             d = Modal(3000)
