@@ -1,7 +1,7 @@
 Public Class Form2
     Private Sub Form2_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         ' The default instance is reused, so the current folder is shown on every opening.
-        If Visible Then TextBox1.Text = pthgsx
+        If Visible Then TextBox1.Text = pthgsx : TextBox1.SelectAll()
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click

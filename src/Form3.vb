@@ -1,7 +1,7 @@
 Public Class Form3
     Private Sub Form3_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         ' Prefilled from the open profile's ICAO, set by the caller before each opening.
-        If Visible Then TextBox1.Text = tmpicao
+        If Visible Then TextBox1.Text = tmpicao : TextBox1.SelectAll()
     End Sub
 
     Private Sub OK_Button_Click(sender As Object, e As EventArgs) Handles OK_Button.Click

@@ -12,6 +12,8 @@ Public Class Form4
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+        ' A line typed under Mono ends in LF alone, while the caller splits the text on CRLF.
+        Texttmp.Text = Replace(Replace(Texttmp.Text, vbCrLf, vbLf), vbLf, vbCrLf)
         txted = True
         Me.Close()
     End Sub

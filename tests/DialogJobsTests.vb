@@ -1,0 +1,116 @@
+''' <summary>J2, J15, J17, J18: the jobs served by the dialogs Form2, Form4, Form3 and Form6.</summary>
+Public Class DialogJobsTests
+    ''' <summary>Runs a step that opens one of the program's dialogs, fills it, presses button.</summary>
+    Private Shared Sub InDialog(stepName As String, fill As Action(Of Form), button As String)
+        Dim r = Ui.Post(Sub() Ui.Click(stepName))
+        Dim d = Ui.Modal()
+        d.Invoke(Sub() fill(d))
+        Ui.Answer(button)
+        Ui.Finish(r)
+    End Sub
+
+    ''' <summary>A fresh folder with the sample profile opened; the optional notices are off.</summary>
+    Private Shared Function OpenSample() As String
+        Dim d = Ui.UseFolder()
+        For i = 0 To 20 : gsx.Module2.msg(i) = 1 : Next
+        Ui.Run(Sub()
+                   F.ListBox3.SelectedIndex = F.ListBox3.Items.IndexOf("ZZZA.ini")
+                   F.list3_down()
+               End Sub)
+        Return d
+    End Function
+
+    <Fact>
+    Public Sub J2_SettingsFolderReloadsListAndIsKeptInDat()
+        Dim d = Ui.UseFolder()
+        Dim d2 = Path.Combine(d, "other")
+        Directory.CreateDirectory(d2)
+        File.Copy(Path.Combine(d, "ZZZA.ini"), Path.Combine(d2, "ZZZB.ini"))
+        InDialog("SettingsToolStripMenuItem2_Click", Sub(x) CType(x, gsx.Form2).TextBox1.Text = d2, "OK")
+        Assert.Equal(d2, gsx.Module2.pthgsx)
+        Assert.Equal({"ZZZB.ini"}, F.ListBox3.Items.Cast(Of String).ToArray())
+        ' Cancel keeps the folder.
+        InDialog("SettingsToolStripMenuItem2_Click", Sub(x) CType(x, gsx.Form2).TextBox1.Text = d, "Cancel")
+        Assert.Equal(d2, gsx.Module2.pthgsx)
+        Ui.Call("savedat")
+        gsx.Module2.pthgsx = ""
+        Ui.Call("loaddat")
+        Assert.Equal(d2, gsx.Module2.pthgsx)
+    End Sub
+
+    <Fact>
+    Public Sub J15_EditorAppliesOnlyCodeThatPassesChecks()
+        OpenSample()
+        Ui.Run(Sub() F.ListBox1.SelectedIndex = 0)
+        Dim gate = Function() CType(Ui.Field("gapa"), String())(CInt(Ui.Field("curgap")))
+        ' A line without a space after "=" is refused and the stand stays as it was (typed lines end in LF
+        ' under Mono).
+        Dim before = gate()
+        Dim r = Ui.Post(Sub() Ui.Click("Button11_Click"))
+        Dim ed = CType(Ui.Modal(), gsx.Form4)
+        ed.Invoke(Sub() ed.Texttmp.Text &= "wingwalkersrightpushback=1" & vbLf)
+        Ui.Answer("Apply")
+        Assert.Contains("Code has not been applied", Ui.Answer("OK"))
+        Ui.Finish(r)
+        Assert.Equal(before, gate())
+        ' Find selects the next match; Cancel changes nothing but keeps the find term.
+        InDialog("Button11_Click", Sub(x)
+                                       Dim e4 = CType(x, gsx.Form4)
+                                       Assert.StartsWith("[gate 1]", e4.Texttmp.Text)
+                                       e4.TextBox1.Text = "MAXWING"
+                                       e4.Button1.PerformClick()
+                                       Assert.Equal("maxwing", e4.Texttmp.SelectedText)
+                                       e4.Texttmp.Text &= "aviramp = 1" & vbCrLf
+                                   End Sub, "Cancel")
+        Assert.Equal(before, gate())
+        Assert.Equal("MAXWING", Ui.Field("srchtxt"))
+        ' A correct edit replaces the stand and its option boxes follow.
+        InDialog("Button11_Click", Sub(x) CType(x, gsx.Form4).Texttmp.Text &= "wingwalkersrightpushback = 1" & vbCrLf, "Apply")
+        Assert.Contains("wingwalkersrightpushback = 1", gate())
+        Assert.True(F.CheckBox12.Checked)
+    End Sub
+
+    <Fact>
+    Public Sub J17_NewFromIcaoBuildsAndSavesProfile()
+        Dim d = OpenSample()
+        Dim r = Ui.Post(Sub() Ui.Click("NewFromICAOToolStripMenuItem_Click"))
+        Dim f3 = CType(Ui.Modal(), gsx.Form3)
+        Assert.Equal("ZZZA", f3.TextBox1.Text)
+        Ui.Answer("OK")
+        Dim sv = Ui.Modal()
+        sv.Invoke(Sub() Assert.Equal(d, CType(F.SaveFileDialog1.InitialDirectory, String)))
+        Ui.Answer("Save")
+        Assert.Contains("non navdata", Ui.Answer("OK"))
+        Ui.Finish(r)
+        Dim txt = File.ReadAllText(Path.Combine(d, "ZZZA-gsxmap.ini"))
+        Assert.Contains("[gate 2]" & vbCrLf & "maxwingspan = 65" & vbCrLf & "hasjetway = 1", txt)
+        Assert.Contains("[parking 1]", txt)
+        Ui.Run(Sub()
+                   F.ListBox3.SelectedIndex = F.ListBox3.Items.IndexOf("ZZZA-gsxmap.ini")
+                   F.list3_down()
+               End Sub)
+        Assert.Equal({"Gate 1", "Gate 2", "Gate 3"}, F.ListBox1.Items.Cast(Of String).ToArray())
+        Assert.Equal(2, F.ListBox2.Items.Count)
+        ' An airport the data does not hold, and Cancel, make nothing.
+        Dim n = Directory.GetFiles(d).Length
+        r = Ui.Post(Sub() Ui.Click("NewFromICAOToolStripMenuItem_Click"))
+        Dim dl = Ui.Modal()
+        dl.Invoke(Sub() CType(dl, gsx.Form3).TextBox1.Text = "QQQQ")
+        Ui.Answer("OK")
+        Assert.Contains("Could Not create profile", Ui.Answer("OK"))
+        Ui.Finish(r)
+        InDialog("NewFromICAOToolStripMenuItem_Click", Sub(x) Return, "Cancel")
+        Assert.Equal("", gsx.Module2.tmpicao)
+        Assert.Equal(n, Directory.GetFiles(d).Length)
+    End Sub
+
+    <Fact>
+    Public Sub J18_NewGateFromTemplateAppearsInItsList()
+        OpenSample()
+        InDialog("NewGateParkingToolStripMenuItem_Click", Sub(x) CType(x, gsx.Form6).TextBox1.Text = "Gate 15", "OK")
+        Assert.Contains("Gate 15", F.ListBox1.Items.Cast(Of String))
+        Assert.Contains("[gate 15]" & vbCrLf & "maxwingspan = 36", CStr(gsx.Module2.dat))
+        InDialog("NewGateParkingToolStripMenuItem_Click", Sub(x) CType(x, gsx.Form6).TextBox1.Text = "parking 3", "Cancel")
+        Assert.Equal(2, F.ListBox2.Items.Count)
+    End Sub
+End Class
