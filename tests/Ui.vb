@@ -114,6 +114,8 @@ Public Module Ui
         For Each p In Directory.GetFiles(Path.Combine(Here, "data"), "*.ini")
             File.Copy(p, Path.Combine(d, Path.GetFileName(p)))
         Next
+        ' Unsaved changes left by an earlier test would ask to be saved on switching.
+        SetField("sav", False)
         Run(Sub()
                 gsx.Module2.pthgsx = d
                 F.get_folder("", True)
