@@ -443,6 +443,7 @@ kk:
                     For j = i To 6
                         mf(j) = mf(j + 1)
                     Next
+                    mf(7) = ""
                 End If
             Next
 
@@ -578,6 +579,7 @@ kk:
             For i = 0 To 7
                 mf(i) = sp(i + 2)
             Next
+            updatemenus()
 
 
             i = Val(sp(10))

@@ -174,12 +174,13 @@ noopenn:
 
         ' Every approach point below the highest one needs a pushback partner, and index 1 has no
         ' suffix. For example, leftapproachpos3 requires pushbackleftapproachpos and
-        ' pushbackleftapproachpos2.
+        ' pushbackleftapproachpos2, each key followed by a space so that pushbackleftapproachpos3
+        ' does not count as pushbackleftapproachpos.
         If po > 1 Then
             For i = 1 To po - 1
                 neww = "pushbackleftapproachpos"
                 If i > 1 Then neww &= i
-                If ggg.Contains(neww) = False Then missi &= neww & vbCrLf
+                If ggg.Contains(neww & " ") = False Then missi &= neww & vbCrLf
             Next
         End If
         po = 0
@@ -194,7 +195,7 @@ noopenn:
             For i = 1 To po - 1
                 neww = "pushbackrightapproachpos"
                 If i > 1 Then neww &= i
-                If ggg.Contains(neww) = False Then
+                If ggg.Contains(neww & " ") = False Then
                     missi &= neww & vbCrLf
                     MsgBox(i)
                 End If

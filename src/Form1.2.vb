@@ -86,7 +86,7 @@ err_:
                     If InStr(LCase(ListBox3.Items(m)), s) > 0 Then ListBox3.SelectedIndex = m : Exit For
                 Next m
             End If
-            If lv1.Items.Count = 0 Then
+            If ListBox15.Items.Count = 0 Then
                 mf(0) = ""
             End If
             updatemenus()
@@ -199,10 +199,10 @@ ee:
 
     Public Sub sort_menu(ByVal ff As String)
         Dim m As Integer, f As Integer = -1
-        ' The recent list holds entries 0 to 7, and the search starts at 1. A hit at f shifts
+        ' The recent list holds entries 0 to 7, and the search starts at 0. A hit at f shifts
         ' entries 0 to f-1 down by one; a miss shifts all of them and drops entry 7. For example,
         ' with A,B,C and ff = C, the list becomes C,A,B.
-        For m = 1 To 7
+        For m = 0 To 7
             If mf(m) = ff Then f = m : Exit For
         Next m
         If f > -1 Then
@@ -328,7 +328,9 @@ ee:
                 ListBox7.Items.Add(nam)
 
             Else
-                ' Both branches fill ListBox8, and the lowercase header keeps its "]".
+                ' Both branches fill ListBox8 with the lowercase header, its "]" removed as for the
+                ' other lists, so get_current_gate finds the section.
+                nam = Replace(nam, "]", "")
                 If InStr(nam, "deice") > 0 Then
                     ListBox8.Items.Add(nam)
                 Else

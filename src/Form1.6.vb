@@ -283,6 +283,9 @@ Partial Public Class Form1
 
 
     Private Sub ListBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox2.SelectedIndexChanged
+        ' A cleared selection returns first, as in ListBox1's handler, so that ListBox1's handler
+        ' clearing this list does not clear the gate just picked.
+        If ListBox2.SelectedIndex < 0 Then Exit Sub
         ListBox5.SelectedIndex = -1
         ListBox1.SelectedIndex = -1
         ListBox7.SelectedIndex = -1

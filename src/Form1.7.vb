@@ -377,7 +377,7 @@ l:
                 If Not a = vbYes Then
                     Exit Sub
                 End If
-                Dim source As String = pthgsx & "\" + ListBox3.SelectedItem
+                Dim source As String = pthgsx & "\" + Replace(Replace(ListBox3.SelectedItem, "^", ""), "~", "")
                 ' The entry leaves the list before the file is deleted. Because errors resume, a
                 ' failed Kill still leaves the entry removed until get_folder reloads the list.
                 ListBox3.Items.Remove(selectedProfile)
