@@ -225,7 +225,7 @@ Partial Public Class Form1
             ' Makes sure the profile ends with a line break, so the appended key starts on its own
             ' line.
             chk_crlf(0)
-            gapa(curgap) = gapa(curgap) + k + l + vbCrLf
+            gapa(curgap) = gapa(curgap) + k + " " + l + vbCrLf
         End If
         set_sav(True)
     End Sub

@@ -260,7 +260,7 @@ Partial Public Class Form1
                     If (InStr(q(n), "=") > 0 And InStr(q(n), "= ") = 0) Then
                         t = Replace(q(n), "=", "= ")
                         If aa < 3 Then
-                            replace_line(q(n), t, False)
+                            gapa(curgap) = Replace(gapa(curgap), q(n), t)
                         Else
                             a &= q(n) & " no space after =" & vbCrLf
                         End If
@@ -278,7 +278,7 @@ Partial Public Class Form1
             i = InStr(gapa(curgap), "pushbackleft")
             Dim i2 As Integer = InStr(gapa(curgap), "pushbackright")
             If i = 0 And i2 = 0 Then
-                add_gap("pushback_labels = Nose Right/Tail Left (LEFT)/Nose Left/Tail Right (RIGHT)")
+                add_gap("pushbacklabels = Nose Right/Tail Left (LEFT)|Nose Left/Tail Right (RIGHT)")
             End If
         End If
 
@@ -573,8 +573,8 @@ l:
             If ve = chrtP + 1 Then
                 w = Split(q(ve), ",")
                 q(ve) = w(0) & "," & w(1) & "," & nocoms(TextBox10.Text) & ")"
-                ' Splitting on "," cut the "]" off the last point, so it is put back here.
-                If ve = UBound(q) Then q(ve) &= "]"
+                ' Splitting on "," cut the "]" off the last point and the "," off the others; both go back here.
+                If ve = UBound(q) Then q(ve) &= "]" Else q(ve) &= ","
             End If
             v &= "(" & q(ve)
         Next

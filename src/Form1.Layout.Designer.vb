@@ -1114,6 +1114,7 @@ Partial Class Form1
         '
         'CheckBox21
         '
+        Me.CheckBox21.Checked = True
         Me.CheckBox21.Location = New System.Drawing.Point(0, 72)
         Me.CheckBox21.Name = "CheckBox21"
         Me.CheckBox21.Size = New System.Drawing.Size(200, 20)

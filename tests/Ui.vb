@@ -81,6 +81,15 @@ Public Module Ui
     End Function
 
     Public Sub Finish(r As IAsyncResult)
+        If Not r.AsyncWaitHandle.WaitOne(30000) Then
+            ' A window no test answered: close what is open so the next tests can run, then fail.
+            Dim d As Form = Modal(500)
+            While d IsNot Nothing
+                Answer("", 1000)
+                d = Modal(500)
+            End While
+            Throw New TimeoutException("a window was left unanswered")
+        End If
         F.EndInvoke(r)
     End Sub
 

@@ -1,0 +1,226 @@
+Imports System.Reflection
+Imports GMap.NET
+Imports GMap.NET.WindowsForms
+
+''' <summary>Map jobs J8, J9, J10, J14, J22 on the sample profile ZZZA.ini, driven by the mouse on the map.</summary>
+Public Class MapJobsTests
+    Implements IDisposable
+    Shared ReadOnly Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+    Shared msgs As Byte()
+
+    ''' <summary>Puts the notices back as they were and leaves nothing unsaved or being edited.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If msgs IsNot Nothing Then Array.Copy(msgs, gsx.Module2.msg, msgs.Length) : msgs = Nothing
+        Ui.SetField("sav", False) : gsx.Module2.ed = False
+    End Sub
+
+    ''' <summary>Opens ZZZA.ini from the profile list and selects a stand (edit mode); notices off.</summary>
+    Shared Sub Open(stand As String)
+        Ui.UseFolder()
+        If msgs Is Nothing Then msgs = CType(gsx.Module2.msg.Clone(), Byte())
+        Ui.SetField("sav", False) : gsx.Module2.ed = False
+        For i = 0 To 20 : gsx.Module2.msg(i) = 1 : Next
+        Ui.Run(Sub()
+                   F.ListBox3.SelectedIndex = F.ListBox3.Items.IndexOf("ZZZA.ini")
+                   F.list3_down()
+                   For Each lb In {F.ListBox1, F.ListBox2}
+                       Dim k = lb.Items.Cast(Of String).ToList().FindIndex(Function(s) s.Trim() = stand)
+                       If k >= 0 Then lb.SelectedIndex = k
+                   Next
+               End Sub)
+    End Sub
+
+    Shared Function Gap() As String
+        Return CType(Ui.Field("gapa"), String())(CInt(Ui.Field("curgap")))
+    End Function
+
+    Shared Function Line(key As String) As String
+        Return Gap().Split({vbCrLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith(key & " ="))
+    End Function
+
+    Shared Function Ov(name As String) As GMapOverlay
+        Return CType(Ui.Field(name), GMapOverlay)
+    End Function
+
+    Shared Sub Mouse(ev As String, p As Drawing.Point)
+        Dim m = GetType(GMapControl).GetMethod(ev, BindingFlags.Instance Or BindingFlags.NonPublic)
+        Ui.Run(Sub() m.Invoke(F.GMapControl1, {New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)}))
+    End Sub
+
+    ''' <summary>A point of the map, dx, dy pixels from its centre.</summary>
+    Shared Function At(dx As Integer, dy As Integer) As Drawing.Point
+        Return New Drawing.Point(F.GMapControl1.Width \ 2 + dx, F.GMapControl1.Height \ 2 + dy)
+    End Function
+
+    Shared Function Local(m As GMapMarker) As Drawing.Point
+        Dim p As Drawing.Point
+        Ui.Run(Sub() p = F.GMapControl1.FromLatLngToLocal(m.Position))
+        Return p
+    End Function
+
+    ''' <summary>Moves the mouse to p and clicks there with the left button.</summary>
+    Shared Sub ClickAt(p As Drawing.Point)
+        Mouse("OnMouseMove", p)
+        Mouse("OnMouseDown", p)
+        Mouse("OnMouseUp", p)
+    End Sub
+
+    ''' <summary>Presses the left button on a marker, drags it by dx, dy pixels and releases it.</summary>
+    Shared Sub Drag(m As GMapMarker, dx As Integer, dy As Integer)
+        Dim p = Local(m)
+        Mouse("OnMouseMove", p)
+        Mouse("OnMouseDown", p)
+        Mouse("OnMouseMove", New Drawing.Point(p.X + dx \ 2, p.Y + dy \ 2))
+        Mouse("OnMouseMove", New Drawing.Point(p.X + dx, p.Y + dy))
+        Mouse("OnMouseUp", New Drawing.Point(p.X + dx, p.Y + dy))
+    End Sub
+
+    ''' <summary>Runs a step that shows a message box, answers it and returns its text.</summary>
+    Shared Function Ask(a As Action, Optional button As String = "") As String
+        Dim r = Ui.Post(a)
+        Dim t = Ui.Answer(button)
+        Ui.Finish(r)
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub J8_PlacePositionByMapClickThenDragIt()
+        Open("Gate 1")
+        Assert.Null(Line("stairs_front_pos"))
+        Ui.Run(Sub() F.ListBox11.SelectedIndex = F.ListBox11.Items.IndexOf("Stairs front"))
+        ClickAt(At(120, -150))
+        Dim placed = Line("stairs_front_pos")
+        Assert.NotNull(placed)
+        Dim mk = Ov("overlayS").Markers.First(Function(m) CStr(m.Tag).StartsWith("stairs_front_pos"))
+        Drag(mk, 40, 30)
+        Dim moved = Line("stairs_front_pos")
+        Assert.NotEqual(placed, moved)
+        Dim v = moved.Split(" "c)
+        Dim p = F.GMapControl1.FromLatLngToLocal(New PointLatLng(Double.Parse(v(2), Inv), Double.Parse(v(3), Inv)))
+        Assert.InRange(p.X, At(160, 0).X - 2, At(160, 0).X + 2)
+        Assert.InRange(p.Y, At(0, -120).Y - 2, At(0, -120).Y + 2)
+        ' A press without a move is a click: it selects the item and writes nothing.
+        mk = Ov("overlayS").Markers.First(Function(m) CStr(m.Tag).StartsWith("stairs_front_pos"))
+        Ui.SetField("sav", False)
+        ClickAt(Local(mk))
+        Assert.Equal(moved, Line("stairs_front_pos"))
+        Assert.False(CBool(Ui.Field("sav")))
+        Assert.Equal("stairs_front_pos", F.marker_.Text.Trim())
+        Assert.True(F.Panel6.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub J9_DrawAndApplyLeftPushbackRoute()
+        Open("Gate 2")
+        Assert.DoesNotContain("pushbackleft", Gap())
+        Ui.Click("Button16_Click")
+        ClickAt(At(-20, 100)) : ClickAt(At(-60, 160)) : ClickAt(At(-140, 190)) : ClickAt(At(-200, 200))
+        ' Ctrl+Z takes the last point back.
+        Ui.Call("Form1_KeyDown", F, New KeyEventArgs(Keys.Control Or Keys.Z))
+        Assert.Equal(3, F.ListBox17.Items.Count)
+        Ui.Click("Button15_Click_1")
+        Assert.NotNull(Line("pushbackleftapproachpos"))
+        Assert.NotNull(Line("pushbackleftapproachpos2"))
+        Dim last = Line("pushbackleftpos").Split(" "c)
+        Dim p = F.GMapControl1.FromLatLngToLocal(New PointLatLng(Double.Parse(last(2), Inv), Double.Parse(last(3), Inv)))
+        Assert.InRange(p.X, At(-140, 0).X - 2, At(-140, 0).X + 2)
+        Assert.Equal(0, F.ListBox17.Items.Count)
+        Assert.EndsWith("*", F.Text)
+    End Sub
+
+    <Fact>
+    Public Sub J10_DrawBoardingRouteThenDeleteOneNode()
+        Open("Gate 2")
+        Assert.Equal("Add Boarding Gate", Ask(Sub() Ui.Click("Button8_Click")))
+        Open("Gate 1")
+        Ui.Click("Button8_Click")
+        ClickAt(At(-200, 120)) : ClickAt(At(-150, 160)) : ClickAt(At(-100, 200))
+        Ui.Click("Button15_Click_1")
+        Dim route = Line("passengerwaypoints")
+        Assert.Equal(3, route.Split("("c).Length - 1)
+        Dim nodes = Ov("Paxoverlay").Markers
+        Assert.Equal({"1|0|", "1|1|", "1|2|"}, nodes.Select(Function(m) CStr(m.Tag).Substring(0, 4)).ToArray())
+        ' Dragging a node rewrites its tuple; a click on the middle node selects it and Delete removes it.
+        Drag(nodes(0), 25, 0)
+        Assert.NotEqual(route, Line("passengerwaypoints"))
+        route = Line("passengerwaypoints")
+        nodes = Ov("Paxoverlay").Markers
+        ClickAt(Local(nodes(1)))
+        Ui.Call("Form1_KeyDown", F, New KeyEventArgs(Keys.Delete))
+        Dim kept = Line("passengerwaypoints")
+        Assert.Equal(2, kept.Split("("c).Length - 1)
+        Assert.Contains(route.Split("("c)(1), kept)
+        Assert.DoesNotContain(route.Split("("c)(2).TrimEnd(","c, "]"c), kept)
+    End Sub
+
+    <Fact>
+    Public Sub J14_DrawApproachPathDragWaypointDeletePath()
+        Open("Gate 1")
+        Assert.True(F.CheckBox21.Checked) ' "Show vehicle paths" is ticked at start
+        Assert.Equal({"£vA1", "£vA2", "£vA3"}, Ov("vhoverlay").Markers.Select(Function(m) CStr(m.Tag)).ToArray())
+        ' The fuel truck has an approach path already; catering has none to delete.
+        Ui.Run(Sub() F.ComboBox1.SelectedIndex = 2)
+        Assert.Equal("Delete Arrive path", Ask(Sub() Ui.Click("Button26_Click_1")))
+        Ui.Run(Sub() F.ComboBox1.SelectedIndex = 3)
+        Assert.Equal("No Arrival found", Ask(Sub() Ui.Click("PictureBox13_Click")))
+        Assert.Contains("Draw Approach route?", Ask(Sub() Ui.Click("Button26_Click_1"), "Yes"))
+        ClickAt(At(-200, 120)) : ClickAt(At(-150, 160)) : ClickAt(At(-100, 200))
+        Ui.Click("Button15_Click_1")
+        Assert.Contains("'appliesTo': ['CateringVehicleFront']", Line("vehicleapproachpaths"))
+        Dim tags = Ov("vhoverlay").Markers.Select(Function(m) CStr(m.Tag)).ToArray()
+        Assert.Equal({"£vA1", "£vA2", "£vA3", "£vB1", "£vB2", "£vB3"}, tags)
+        ' CheckBox25 limits the map to the vehicle of ComboBox2; CheckBox21 shows the paths.
+        Ui.Run(Sub() F.CheckBox25.Checked = True)
+        Ui.Run(Sub() F.ComboBox2.SelectedIndex = 3)
+        Assert.Equal("£vB1", CStr(Ov("vhoverlay").Markers.First().Tag))
+        Ui.Run(Sub() F.ComboBox2.SelectedIndex = 2)
+        Assert.Equal(3, Ov("vhoverlay").Markers.Where(Function(m) CStr(m.Tag).StartsWith("£vA")).Count)
+        Ui.Run(Sub() F.CheckBox21.Checked = False)
+        Ui.Call("CheckBox25_MouseUp", Nothing, Nothing)
+        Assert.Equal(0, Ov("vhoverlay").Markers.Count)
+        Ui.Run(Sub() F.CheckBox21.Checked = True)
+        Ui.Run(Sub() F.CheckBox25.Checked = False)
+        Ui.Call("CheckBox21_MouseUp", Nothing, Nothing)
+        Dim before = Line("vehicleapproachpaths")
+        Drag(Ov("vhoverlay").Markers(4), 30, -20)
+        Dim after = Line("vehicleapproachpaths")
+        Assert.NotEqual(before, after)
+        Assert.Equal(6, Ov("vhoverlay").Markers.Count)
+        Assert.Contains("Remove Catering Front 'approach' path?", Ask(Sub() Ui.Click("PictureBox13_Click"), "Yes"))
+        Assert.DoesNotContain("Catering", Line("vehicleapproachpaths"))
+        Assert.Equal(3, Ov("vhoverlay").Markers.Count)
+    End Sub
+
+    Shared Sub Tick(k As Boolean)
+        Ui.Run(Sub()
+                   F.CheckBox17.Checked = k
+                   F.CheckBox20.Checked = k
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub J22_TaxiwayAndParkingOverlays()
+        Open("")
+        Dim d = Path.GetDirectoryName(CStr(Ui.Field("curf")))
+        Ui.Run(Sub() F.CheckBox17.Checked = True)
+        Ui.Call("CheckBox17_MouseUp", Nothing, Nothing)
+        Assert.Equal(6, Ov("txoverlay").Routes.Count)
+        Assert.Equal(New PointLatLng(46.4995, 8.4995), Ov("txoverlay").Routes(0).Points(0))
+        Ui.Run(Sub() F.CheckBox20.Checked = True)
+        Ui.Call("CheckBox20_MouseUp", Nothing, Nothing)
+        Dim circles = Ov("overlayPa").Markers.Cast(Of gsx.GMarkerCircle).ToList()
+        Assert.Equal({"Gate 1", "Gate 2", "Gate 3", "Parking 1", "Parking 2"}, circles.Select(Function(c) c.Label).ToArray())
+        Assert.Equal(26.0, circles(1).RadiusMeters, 3)
+        Assert.Equal(New PointLatLng(46.5, 8.5008), circles(1).Position)
+        ' Unticked, the overlays go; another airport has no data.
+        Tick(False)
+        Ui.Call("CheckBox17_MouseUp", Nothing, Nothing)
+        Ui.Call("CheckBox20_MouseUp", Nothing, Nothing)
+        Assert.False(F.GMapControl1.Overlays.Contains(Ov("txoverlay")) Or F.GMapControl1.Overlays.Contains(Ov("overlayPa")))
+        Ui.SetField("curf", Path.Combine(d, "ZZZB.ini"))
+        Tick(True)
+        Assert.Equal("No taxiway data", Ask(Sub() Ui.Call("CheckBox17_MouseUp", Nothing, Nothing)))
+        Assert.Equal("No taxiway data", Ask(Sub() Ui.Call("CheckBox20_MouseUp", Nothing, Nothing)))
+        Tick(False)
+    End Sub
+End Class
