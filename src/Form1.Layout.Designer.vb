@@ -355,7 +355,7 @@ Partial Class Form1
         'CouatlConfigToolStripMenuItem
         '
         Me.CouatlConfigToolStripMenuItem.Name = "CouatlConfigToolStripMenuItem"
-        Me.CouatlConfigToolStripMenuItem.Text = "Couatl Config"
+        Me.CouatlConfigToolStripMenuItem.Text = "Add-on Config"
         '
         'ToolStripSeparator3
         '

@@ -37,7 +37,7 @@ Partial Class Form2
         Me.Label1.Name = "Label1"
         Me.Label1.Size = New System.Drawing.Size(95, 13)
         Me.Label1.TabIndex = 0
-        Me.Label1.Text = "GSX profile folder:"
+        Me.Label1.Text = "Profile folder:"
         '
         'TextBox1
         '
