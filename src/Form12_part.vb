@@ -526,6 +526,8 @@ r1:
                     If UBound(s1) > 0 Then
                         marker_.Text = pos
                         circle_selected("", s1(0), s1(1))
+                        ' The boxes get the stored position and heading, as a click on the item's marker fills them.
+                        TextBox4.Text = s1(0) & " " & s1(1) : TextBox8.Text = s1(2) : TextBox1.Text = s1(2) : arwang = dec_(s1(2)) : TextBox6.Text = s1(3)
                         If mapzoom < 20 Then mapzoom = 20 : GMapControl1.Zoom = mapzoom
                         GMapControl1.Position = New GMap.NET.PointLatLng(dec_(s1(0)), dec_(s1(1)))
                     End If

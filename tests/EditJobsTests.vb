@@ -222,14 +222,17 @@ Public Class EditJobsTests
     End Sub
 
     <Fact>
-    Public Sub J13_SystemNeedsVdgsRotationNeedsItemHeadingOver180StoredNegative()
+    Public Sub J13_SystemNeedsVdgsRotateKeepsListedVdgsHeadingOver180StoredNegative()
         Open("Parking 1")
         Ui.Run(Sub() F.ListBox13.SelectedIndex = F.ListBox13.Items.IndexOf("AGNIS"))
         Assert.Equal("First, add a VDGS position", Answers(Sub() Ui.Call("ListBox13_MouseDown", Nothing, Nothing)))
         Assert.Null(Line("parkingsystem"))
         Assert.Equal("Select an item", Answers(Sub() Ui.Click("Button1_Click")))
+        ' A VDGS position chosen from the list keeps its place when turned.
         Open("Gate 1")
-        ClickMarker("parkingsystem_objectposition")
+        Ui.Run(Sub() F.ListBox6.SelectedIndex = F.ListBox6.Items.IndexOf("VDGS position"))
+        Ui.Call("ListBox6_MouseUp", Nothing, Nothing)
+        Assert.True(F.Panel7.Visible)
         Ui.Run(Sub() F.CheckBox4.Checked = True)
         Ui.Click("Button9_Click")
         Assert.Equal("350", F.TextBox1.Text)
