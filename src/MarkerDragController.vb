@@ -51,7 +51,7 @@ Public Class MarkerDragController
     End Sub
 
     Private Sub map_MouseMove(sender As Object, e As MouseEventArgs)
-        If marker Is Nothing Then Exit Sub
+        If marker Is Nothing OrElse e.Button <> MouseButtons.Left Then Exit Sub
         If Not moved AndAlso Math.Abs(e.X - pressAt.X) <= SystemInformation.DragSize.Width \ 2 _
             AndAlso Math.Abs(e.Y - pressAt.Y) <= SystemInformation.DragSize.Height \ 2 Then Exit Sub
         moved = True

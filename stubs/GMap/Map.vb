@@ -165,7 +165,7 @@ Namespace GMap.NET.WindowsForms
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
-            If dragging AndAlso CanDragMap AndAlso (Math.Abs(e.X - dragStart.X) > 2 OrElse Math.Abs(e.Y - dragStart.Y) > 2 OrElse moved) Then
+            If dragging AndAlso CanDragMap AndAlso e.Button = DragButton AndAlso (Math.Abs(e.X - dragStart.X) > 2 OrElse Math.Abs(e.Y - dragStart.Y) > 2 OrElse moved) Then
                 moved = True
                 _position = proj.FromPixelToLatLng(dragCenter.X - (e.X - dragStart.X), dragCenter.Y - (e.Y - dragStart.Y), _zoom)
                 Invalidate()
