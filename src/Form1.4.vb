@@ -90,7 +90,6 @@ Partial Public Class Form1
                     Case 2
                         RadioButton3.Checked = True
                 End Select
-                TextBox10.Text = vv1(2)
                 Const length As Integer = 20
 
                 Dim gr As Graphics = Graphics.FromImage(bmp1)
@@ -110,6 +109,8 @@ Partial Public Class Form1
                     PictureBox7.Invalidate()
                     isRealDrag = False
                 End If
+                ' Set after the chart is redrawn, which fills the box with the route's highest value.
+                TextBox10.Text = vv1(2)
                 Exit Sub
             End If
         End If

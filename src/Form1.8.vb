@@ -506,6 +506,7 @@ xxx:
                 ' problem.
                 gapa(curgap) = Mid(.Texttmp.Text, 2)
                 parse_gate()
+                set_sav(True)
             End If
             srchtxt = .TextBox1.Text
         End With

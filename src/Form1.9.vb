@@ -94,6 +94,8 @@ Partial Public Class Form1
         dat = Replace(dat, "[[", "[")
         dat &= vbCrLf & "[" & LCase(_newgate) & "]" & vbCrLf & rp
         new_profile()
+        calc_score()
+        set_sav(True)
 
 
     End Sub

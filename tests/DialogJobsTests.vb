@@ -68,6 +68,7 @@ Public Class DialogJobsTests
         InDialog("Button11_Click", Sub(x) CType(x, gsx.Form4).Texttmp.Text &= "wingwalkersrightpushback = 1" & vbCrLf, "Apply")
         Assert.Contains("wingwalkersrightpushback = 1", gate())
         Assert.True(F.CheckBox12.Checked)
+        Assert.EndsWith("*", F.Text)
     End Sub
 
     <Fact>
@@ -110,6 +111,8 @@ Public Class DialogJobsTests
         InDialog("NewGateParkingToolStripMenuItem_Click", Sub(x) CType(x, gsx.Form6).TextBox1.Text = "Gate 15", "OK")
         Assert.Contains("Gate 15", F.ListBox1.Items.Cast(Of String))
         Assert.Contains("[gate 15]" & vbCrLf & "maxwingspan = 36", CStr(gsx.Module2.dat))
+        Assert.EndsWith("*", F.Text)
+        Assert.Contains("Gate 15", F.ListBox15.Items.Cast(Of String))
         InDialog("NewGateParkingToolStripMenuItem_Click", Sub(x) CType(x, gsx.Form6).TextBox1.Text = "parking 3", "Cancel")
         Assert.Equal(2, F.ListBox2.Items.Count)
     End Sub

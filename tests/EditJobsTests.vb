@@ -137,6 +137,9 @@ Public Class EditJobsTests
         Assert.Equal("3", F.TextBox15.Text)
         Dim pts = Chart()
         Assert.Equal(3, pts.Count)
+        ' A node's marker on the map shows that node's height, not the route's highest.
+        ClickMarker("1|0|")
+        Assert.Equal("0", F.TextBox10.Text)
         Ui.Call("PictureBox7_MouseClick", Nothing, New MouseEventArgs(MouseButtons.Left, 1, pts(1).X, pts(1).Y, 0))
         Assert.Equal("2", F.TextBox10.Text)
         Ui.Run(Sub() F.TextBox10.Text = "3")

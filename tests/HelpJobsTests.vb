@@ -1,29 +1,5 @@
-Imports System.Net
-
 ''' <summary>J24 (Help menu) and J25 (files opened in the text editor).</summary>
 Public Class HelpJobsTests
-    Private Const VersionUrl As String = "https://www.flightsim-tools.example/gsxvrs"
-
-    ''' <summary>Answers the update check's address with Latest, in place of the network.</summary>
-    Private Class VersionSite
-        Inherits WebRequest
-        Implements IWebRequestCreate
-        Public Shared Latest As String
-        Public Overrides Property Method As String
-        Public Function CreateRequest(uri As Uri) As WebRequest Implements IWebRequestCreate.Create
-            Return New VersionSite()
-        End Function
-        Public Overrides Function GetResponse() As WebResponse
-            Return New Reply()
-        End Function
-        Private Class Reply
-            Inherits WebResponse
-            Public Overrides Function GetResponseStream() As Stream
-                Return New MemoryStream(Text.Encoding.ASCII.GetBytes(Latest))
-            End Function
-        End Class
-    End Class
-
     ''' <summary>Makes the current folder one where each of names (a program or a URL, which this Mono
     ''' looks up as a path from the current folder) is a script that notes its call; returns the notes file.</summary>
     Private Shared Function Recorder(ParamArray names() As String) As String
@@ -54,16 +30,19 @@ Public Class HelpJobsTests
         Dim search = "https://flightsim.to/search/?q=EGLL+GSX"
         Dim notes = "https://www.fsdreamteam.com/couatl_liveupdate_notes.html"
         Dim old = Environment.CurrentDirectory
-        WebRequest.RegisterPrefix(VersionUrl, New VersionSite())
+        ' The update site: a folder of its own holding the version file, through the stand-in's setting.
+        Dim site = Path.Combine(Path.GetTempPath(), "gsxsite" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(site)
+        Environment.SetEnvironmentVariable("XMLHTTP_SITE", site)
         Try
             Dim log = Recorder(home, search, notes)
             ' A newer version offers the download page; Yes opens it.
-            VersionSite.Latest = "3.60"
+            File.WriteAllText(Path.Combine(site, "gsxvrs"), "3.60")
             r = Ui.Post(Sub() Ui.Click("CheckForUpdateToolStripMenuItem_Click"))
             Assert.Contains("Update is available:3.60", Ui.Answer("Yes"))
             Ui.Finish(r)
             Called(log, home)
-            VersionSite.Latest = "3.56"
+            File.WriteAllText(Path.Combine(site, "gsxvrs"), "3.56")
             r = Ui.Post(Sub() Ui.Click("CheckForUpdateToolStripMenuItem_Click"))
             Assert.Contains("You have the latest version.", Ui.Answer("OK"))
             Ui.Finish(r)
@@ -79,6 +58,7 @@ Public Class HelpJobsTests
             Called(log, notes)
         Finally
             Environment.CurrentDirectory = old
+            Environment.SetEnvironmentVariable("XMLHTTP_SITE", Nothing)
         End Try
     End Sub
 

@@ -195,6 +195,12 @@ Namespace GMap.NET.WindowsForms
             If MarkerAt(e.Location) Is Nothing Then RaiseEvent OnMapDoubleClick(FromLocalToLatLng(e.X, e.Y), e)
         End Sub
 
+        ' Takes focus when the mouse enters, as the real control does, so that wheel messages reach it.
+        Protected Overrides Sub OnMouseEnter(e As EventArgs)
+            MyBase.OnMouseEnter(e)
+            Focus()
+        End Sub
+
         Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
             MyBase.OnMouseWheel(e)
             Dim before As PointLatLng = FromLocalToLatLng(e.X, e.Y)
