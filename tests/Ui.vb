@@ -18,11 +18,19 @@ Public Module Ui
         ' The program reads system\ and writes gsx.dat beside the executable that hosts it.
         My.Computer.FileSystem.CopyDirectory(Path.Combine(Here, "system"), Path.Combine(Application.StartupPath, "system"), True)
         File.Delete(Path.Combine(Application.StartupPath, "gsx.dat"))
-        Dim t As New Thread(Sub() gsx.My.MyApplication.Main(New String() {}))
+        Dim failed As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Try
+                                    gsx.My.MyApplication.Main(New String() {})
+                                Catch ex As Exception When Not TypeOf ex Is ThreadAbortException
+                                    failed = ex
+                                End Try
+                            End Sub)
         t.SetApartmentState(ApartmentState.STA)
         t.IsBackground = True
         t.Start()
         F = WaitFor(Function() Application.OpenForms.OfType(Of gsx.Form1).FirstOrDefault(Function(x) x.Visible))
+        If F Is Nothing Then Throw New Exception("the program showed no main window", failed)
         ' Answers what the start shows (the missing default folder, the backup notice) until it is idle.
         Dim d As Form = Modal(3000)
         While d IsNot Nothing
