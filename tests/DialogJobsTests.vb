@@ -42,17 +42,16 @@ Public Class DialogJobsTests
     Public Sub J15_EditorAppliesOnlyCodeThatPassesChecks()
         OpenSample()
         Ui.Run(Sub() F.ListBox1.SelectedIndex = 0)
-        Dim gate = Function() CType(Ui.Field("gapa"), String())(CInt(Ui.Field("curgap")))
         ' A line without a space after "=" is refused and the stand stays as it was (typed lines end in LF
         ' under Mono).
-        Dim before = gate()
+        Dim before = Gap()
         Dim r = Ui.Post(Sub() Ui.Click("Button11_Click"))
         Dim ed = CType(Ui.Modal(), gsx.Form4)
         ed.Invoke(Sub() ed.Texttmp.Text &= "wingwalkersrightpushback=1" & vbLf)
         Ui.Answer("Apply")
         Assert.Contains("Code has not been applied", Ui.Answer("OK"))
         Ui.Finish(r)
-        Assert.Equal(before, gate())
+        Assert.Equal(before, Gap())
         ' Find selects the next match; Cancel changes nothing but keeps the find term.
         InDialog("Button11_Click", Sub(x)
                                        Dim e4 = CType(x, gsx.Form4)
@@ -62,11 +61,11 @@ Public Class DialogJobsTests
                                        Assert.Equal("maxwing", e4.Texttmp.SelectedText)
                                        e4.Texttmp.Text &= "aviramp = 1" & vbCrLf
                                    End Sub, "Cancel")
-        Assert.Equal(before, gate())
+        Assert.Equal(before, Gap())
         Assert.Equal("MAXWING", Ui.Field("srchtxt"))
         ' A correct edit replaces the stand and its option boxes follow.
         InDialog("Button11_Click", Sub(x) CType(x, gsx.Form4).Texttmp.Text &= "wingwalkersrightpushback = 1" & vbCrLf, "Apply")
-        Assert.Contains("wingwalkersrightpushback = 1", gate())
+        Assert.Contains("wingwalkersrightpushback = 1", Gap())
         Assert.True(F.CheckBox12.Checked)
         Assert.EndsWith("*", F.Text)
     End Sub

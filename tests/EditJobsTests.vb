@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports GMap.NET.WindowsForms
-
 ''' <summary>Edit jobs J7, J11, J12, J13, J20 on the sample profile ZZZA.ini, through Form1's own handlers.</summary>
 Public Class EditJobsTests
     ''' <summary>Opens ZZZA.ini, selects a stand and turns edit mode on; notices off, nothing pending.</summary>
@@ -29,18 +26,6 @@ Public Class EditJobsTests
                End Sub)
     End Sub
 
-    Shared Function Gap() As String
-        Return CType(Ui.Field("gapa"), String())(CInt(Ui.Field("curgap")))
-    End Function
-
-    Shared Sub SetGap(s As String)
-        CType(Ui.Field("gapa"), String())(CInt(Ui.Field("curgap"))) = s
-    End Sub
-
-    Shared Function Line(key As String) As String
-        Return Gap().Split({vbCrLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith(key & " ="))
-    End Function
-
     ''' <summary>Runs a step, answers the windows it shows with the buttons in turn (any further one with
     ''' its first button) and returns their texts joined with "|".</summary>
     Shared Function Answers(a As Action, ParamArray buttons() As String) As String
@@ -61,19 +46,11 @@ Public Class EditJobsTests
         Ui.Call(box.Name & "_MouseUp", Nothing, Nothing)
     End Sub
 
-    ''' <summary>Moves the mouse to p on the map and clicks there with the left button.</summary>
-    Shared Sub ClickAt(p As Drawing.Point)
-        For Each ev In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
-            Dim m = GetType(GMapControl).GetMethod(ev, BindingFlags.Instance Or BindingFlags.NonPublic)
-            Ui.Run(Sub() m.Invoke(F.GMapControl1, {New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0)}))
-        Next
-    End Sub
-
     ''' <summary>Clicks the marker of a key on the map.</summary>
     Shared Sub ClickMarker(key As String)
         Dim p As Drawing.Point
         Ui.Run(Sub() p = F.GMapControl1.FromLatLngToLocal(F.GMapControl1.Overlays.SelectMany(Function(o) o.Markers).First(Function(m) CStr(m.Tag).StartsWith(key)).Position))
-        ClickAt(p)
+        MapJobsTests.ClickAt(p)
     End Sub
 
     <Fact>
@@ -204,7 +181,7 @@ Public Class EditJobsTests
         Open("Parking 1")
         Ui.Run(Sub() F.ListBox6.SelectedIndex = F.ListBox6.Items.IndexOf("VDGS position"))
         Ui.Call("ListBox6_MouseUp", Nothing, Nothing)
-        ClickAt(New Drawing.Point(F.GMapControl1.Width \ 2 + 60, F.GMapControl1.Height \ 2 + 40))
+        MapJobsTests.ClickAt(MapJobsTests.At(60, 40))
         Dim placed = Line("parkingsystem_objectposition").Split(" "c)
         Assert.Equal({"0.0", "0"}, placed.Skip(4).ToArray())
         Assert.Equal("parkingsystem = Marshaller", Line("parkingsystem"))

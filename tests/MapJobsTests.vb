@@ -23,20 +23,9 @@ Public Class MapJobsTests
         Ui.Run(Sub()
                    F.ListBox3.SelectedIndex = F.ListBox3.Items.IndexOf("ZZZA.ini")
                    F.list3_down()
-                   For Each lb In {F.ListBox1, F.ListBox2}
-                       Dim k = lb.Items.Cast(Of String).ToList().FindIndex(Function(s) s.Trim() = stand)
-                       If k >= 0 Then lb.SelectedIndex = k
-                   Next
                End Sub)
+        EditJobsTests.Pick(stand)
     End Sub
-
-    Shared Function Gap() As String
-        Return CType(Ui.Field("gapa"), String())(CInt(Ui.Field("curgap")))
-    End Function
-
-    Shared Function Line(key As String) As String
-        Return Gap().Split({vbCrLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith(key & " ="))
-    End Function
 
     Shared Function Ov(name As String) As GMapOverlay
         Return CType(Ui.Field(name), GMapOverlay)

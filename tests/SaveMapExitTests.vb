@@ -37,14 +37,6 @@ Public Class SaveMapExitTests
         Return t
     End Function
 
-    Shared Function Gate() As String
-        Return CType(Ui.Field("gapa"), String())(CInt(Ui.Field("curgap")))
-    End Function
-
-    Shared Sub SetGate(s As String)
-        CType(Ui.Field("gapa"), String())(CInt(Ui.Field("curgap"))) = s
-    End Sub
-
     Shared Function Menu() As String()
         Dim m As String() = Nothing
         Ui.Run(Sub() m = {F.ToolStripMenuItem3, F.ToolStripMenuItem4, F.ToolStripMenuItem5, F.ToolStripMenuItem6,
@@ -67,7 +59,7 @@ Public Class SaveMapExitTests
         Dim p = Open()
         Dim before = File.ReadAllText(p)
         ' A deboarding route without its gate: chk_code reports it and the save button refuses.
-        SetGate(Gate().Replace("passengerentergatepos_deboarding = (46.49990,8.49975,4.0)" & vbCrLf, ""))
+        SetGap(Gap().Replace("passengerentergatepos_deboarding = (46.49990,8.49975,4.0)" & vbCrLf, ""))
         Dim t = Answers(Sub() Ui.Click("Button24_Click"), "OK", "OK")
         Assert.Contains("Deboarding has no Gate", t)
         Assert.Contains("Profile not saved", t)
@@ -179,7 +171,7 @@ Public Class SaveMapExitTests
         Ui.Call("CheckBox13_MouseUp", Nothing, Nothing)
         Assert.Equal({MarkerTooltipMode.Never}, modes())
         ' Hide added pushback: the added (blue) route is drawn only while the box is clear.
-        SetGate(Gate() & "pushbackaddpos = [{'approach': [(46.50040,8.50010,180),(46.50070,8.50010,180)], 'pos': (46.50070,8.50010,180), 'label': 'Extra'}]" & vbCrLf)
+        SetGap(Gap() & "pushbackaddpos = [{'approach': [(46.50040,8.50010,180),(46.50070,8.50010,180)], 'pos': (46.50070,8.50010,180), 'label': 'Extra'}]" & vbCrLf)
         Dim blue = Function() CType(Ui.Field("plroverlay"), GMapOverlay).Routes(2).Points.Count
         Ui.Call("CheckBox18_MouseUp", Nothing, Nothing)
         Assert.Equal(2, blue())

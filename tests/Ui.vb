@@ -123,6 +123,20 @@ Public Module Ui
         GetType(gsx.Form1).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).SetValue(F, v)
     End Sub
 
+    ''' <summary>The text of the chosen stand (gapa(curgap)).</summary>
+    Public Function Gap() As String
+        Return CType(Field("gapa"), String())(CInt(Field("curgap")))
+    End Function
+
+    Public Sub SetGap(s As String)
+        CType(Field("gapa"), String())(CInt(Field("curgap"))) = s
+    End Sub
+
+    ''' <summary>The chosen stand's line of key, or Nothing.</summary>
+    Public Function Line(key As String) As String
+        Return Gap().Split({vbCrLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith(key & " ="))
+    End Function
+
     ''' <summary>A fresh profile folder holding the sample profiles of tests/data, listed by the program.</summary>
     Public Function UseFolder() As String
         Start()
