@@ -260,7 +260,7 @@ v:      MsgBox(ErrorToString())
                 arrow = 0
             End If
         End If
-        If bus_active(True) = -1 Then MsgBox("profile not saved") : Exit Sub
+        If curgap <> -1 AndAlso bus_active(True) = -1 Then MsgBox("profile not saved") : Exit Sub
         For k = 0 To UBound(gapa)
             If gapa(k) <> "" Then
                 ' Puts back the "[" taken off each section.

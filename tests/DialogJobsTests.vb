@@ -106,12 +106,16 @@ Public Class DialogJobsTests
 
     <Fact>
     Public Sub J18_NewGateFromTemplateAppearsInItsList()
-        OpenSample()
+        Dim d = OpenSample()
         InDialog("NewGateParkingToolStripMenuItem_Click", Sub(x) CType(x, gsx.Form6).TextBox1.Text = "Gate 15", "OK")
         Assert.Contains("Gate 15", F.ListBox1.Items.Cast(Of String))
         Assert.Contains("[gate 15]" & vbCrLf & "maxwingspan = 36", CStr(gsx.Module2.dat))
         Assert.EndsWith("*", F.Text)
         Assert.Contains("Gate 15", F.ListBox15.Items.Cast(Of String))
+        ' With no stand in edit, Yes to the exit prompt writes the new gate.
+        Dim closing = Sub() Ui.Call("Form1_FormClosing", F, New FormClosingEventArgs(CloseReason.UserClosing, False))
+        Assert.Contains("|Profile saved", SaveMapExitTests.Answers(closing, "Yes", "OK"))
+        Assert.Contains("[gate 15]", File.ReadAllText(Path.Combine(d, "ZZZA.ini")))
         InDialog("NewGateParkingToolStripMenuItem_Click", Sub(x) CType(x, gsx.Form6).TextBox1.Text = "parking 3", "Cancel")
         Assert.Equal(2, F.ListBox2.Items.Count)
     End Sub
