@@ -3,9 +3,10 @@ Imports GMap.NET.WindowsForms
 ''' <summary>J3-J6, J19, J23: opening a profile and browsing its stands, on the sample profile ZZZA.ini.</summary>
 Public Class BrowseJobsTests
     ''' <summary>A fresh folder listed in browse view (no edit, no preview, notices off), with ZZZB.ini
-    ''' holding one stand of kind none and one of another kind.</summary>
-    Shared Function Folder() As String
+    ''' holding one stand of kind none and one of another kind; with py, ZZZA.ini has a .py file beside it.</summary>
+    Shared Function Folder(Optional py As Boolean = False) As String
         Dim d = Ui.UseFolder()
+        If py Then File.WriteAllText(Path.Combine(d, "ZZZA.py"), "")
         File.WriteAllText(Path.Combine(d, "ZZZB.ini"), String.Join(vbCrLf, {"[general]", "creator = t", "",
             "[none 1]", "maxwingspan = 20", "this_parking_pos = 46.49800 8.49900 90", "",
             "[ramp 1]", "maxwingspan = 20", "this_parking_pos = 46.49800 8.49950 90", ""}))
@@ -45,12 +46,8 @@ Public Class BrowseJobsTests
 
     <Fact>
     Public Sub J3_OpenFromListMenuAndRecentListsPlotsAndRates()
-        Dim d = Folder()
-        File.WriteAllText(Path.Combine(d, "ZZZA.py"), "")
-        Ui.Run(Sub()
-                   F.get_folder("", True)
-                   F.PictureBox5.Image = Nothing
-               End Sub)
+        Dim d = Folder(True)
+        Ui.Run(Sub() F.PictureBox5.Image = Nothing)
         Open("ZZZA.ini^")
         gsx.Module2.msg(5) = 0
         Dim r = Ui.Post(Sub() Ui.Call("ListBox3_MouseUp", Nothing, Nothing))
@@ -235,12 +232,8 @@ Public Class BrowseJobsTests
 
     <Fact>
     Public Sub J19_DeleteProfileFromListMenu()
-        Dim d = Folder()
-        File.WriteAllText(Path.Combine(d, "ZZZA.py"), "")
-        Ui.Run(Sub()
-                   F.get_folder("", True)
-                   F.ListBox3.SelectedIndex = -1
-               End Sub)
+        Dim d = Folder(True)
+        Ui.Run(Sub() F.ListBox3.SelectedIndex = -1)
         Dim del = Sub(answer As String)
                       Dim r = Ui.Post(Sub() Ui.Call("ContextMenuStrip1_ItemClicked", Nothing, New ToolStripItemClickedEventArgs(F.DeleteToolStripMenuItem)))
                       Assert.Contains(If(answer = "", "Please Select", "delete: ZZZA.ini^?"), Ui.Answer(answer))

@@ -101,6 +101,13 @@ Public Class EditJobsTests
         Assert.Equal("pushbacklabels = Nose Right/Tail Left (LEFT)|Nose Left/Tail Right (RIGHT)", Line("pushbacklabels"))
     End Sub
 
+    ''' <summary>Gate 1 in edit mode with its boarding route picked for the height chart.</summary>
+    Shared Sub BoardingChart()
+        Open("Gate 1")
+        Ui.Run(Sub() F.RadioButton2.Checked = True)
+        Ui.Call("RadioButton2_MouseUp", Nothing, Nothing)
+    End Sub
+
     Shared Function Chart() As List(Of Drawing.Point)
         Dim xc = CType(Ui.Field("xc"), List(Of Double)), yc = CType(Ui.Field("yc"), List(Of Double))
         Return xc.Select(Function(x, i) New Drawing.Point(CInt(x), CInt(yc(i)))).ToList()
@@ -108,9 +115,7 @@ Public Class EditJobsTests
 
     <Fact>
     Public Sub J11_HeightChartSetsAPointAndAllPoints()
-        Open("Gate 1")
-        Ui.Run(Sub() F.RadioButton2.Checked = True)
-        Ui.Call("RadioButton2_MouseUp", Nothing, Nothing)
+        BoardingChart()
         Assert.Equal("3", F.TextBox15.Text)
         Dim pts = Chart()
         Assert.Equal(3, pts.Count)
@@ -130,9 +135,7 @@ Public Class EditJobsTests
 
     <Fact>
     Public Sub J11_PathWidthIsOneToFiveMetresAndSavedBeforeTheHeight()
-        Open("Gate 1")
-        Ui.Run(Sub() F.RadioButton2.Checked = True)
-        Ui.Call("RadioButton2_MouseUp", Nothing, Nothing)
+        BoardingChart()
         For Each w In {"6", "0.5"}
             Ui.Run(Sub() F.TextBox15.Text = w)
             Assert.Equal("Width Size 1 - 5 m", Answers(Sub() Ui.Click("Button25_Click")))
