@@ -4,7 +4,7 @@ Public Class Form8
     End Sub
 
     Private Sub Form8_Resize(sender As Object, e As EventArgs) Handles Me.Resize
-        lv1.Width = Me.Width() - 3 - 0
+        lv1.Width = Me.ClientSize.Width - 2 * lv1.Left
         reset_width()
     End Sub
 

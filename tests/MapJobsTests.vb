@@ -178,6 +178,17 @@ Public Class MapJobsTests
         Assert.Contains("Remove Catering Front 'approach' path?", Ask(Sub() Ui.Click("PictureBox13_Click"), "Yes"))
         Assert.DoesNotContain("Catering", Line("vehicleapproachpaths"))
         Assert.Equal(3, Ov("vhoverlay").Markers.Count)
+        ' The list of paths stays inside its window when the window is resized.
+        Dim r = Ui.Post(Sub() Ui.Click("Button12_Click"))
+        Dim d = Ui.Modal(), fits As Boolean
+        d.Invoke(Sub()
+                     d.Width = 700
+                     Dim lv = Ui.All(d).OfType(Of ListView).First()
+                     fits = lv.Right <= d.ClientSize.Width
+                     d.Close()
+                 End Sub)
+        Ui.Finish(r)
+        Assert.True(fits)
     End Sub
 
     Shared Sub Tick(k As Boolean)
