@@ -125,9 +125,11 @@ Partial Public Class Form1
         On Error Resume Next
         If TextBox7.Text = "" Then TextBox7.Text = "Nose Right/Tail Left (LEFT)"
         If TextBox12.Text = "" Then TextBox12.Text = "Nose Left/Tail Right (RIGHT)"
-        ' Empty labels get the defaults; left and right are joined with "|".
+        ' Empty labels get the defaults; left and right are joined with "|". A stand without the
+        ' line gets it added; once written, the labels are no longer pending.
         s = TextBox7.Text & "|" & TextBox12.Text
-        replace_line("pushbacklabels", s, True)
+        If InStr(gapa(curgap), "pushbacklabels") = 0 Then add_gap("pushbacklabels = " & s) Else replace_line("pushbacklabels", s, True)
+        pshlab = False
     End Sub
     ''' <summary>
     ''' Returns True when a missing gate or a possible error was reported.
@@ -305,9 +307,9 @@ Partial Public Class Form1
         Else
         End If
         t = get_vehic_line()
-        ' Empty entries in the vehicle line are removed by dropping ",,".
+        ' Empty entries in the vehicle line are removed by turning ",," into ",".
         If InStr(t, ",,") > 0 Then
-            Dim k As String = Replace(t, ",,", "")
+            Dim k As String = Replace(t, ",,", ",")
             gapa(curgap) = Replace(gapa(curgap), t, k)
         End If
         ' The map is redrawn only after a gatepos height was added, because only that message

@@ -72,6 +72,12 @@ Public Class EditJobsTests
         Ui.Click("Button19_Click")
         Ui.SetField("curgap", -1)
         Assert.Equal("Select a parking slot/gate.", Answers(Sub() Ui.Click("PictureBox3_Click")))
+        ' A stand without a labels line keeps the label typed there, not the defaults.
+        Open("Gate 2")
+        Ui.Run(Sub() F.TextBox7.Text = "Tail Left")
+        Ui.Call("TextBox7_KeyPress", Nothing, New KeyPressEventArgs("t"c))
+        Ui.Click("Button19_Click")
+        Assert.Equal("pushbacklabels = Tail Left|Nose Left/Tail Right (RIGHT)", Line("pushbacklabels"))
     End Sub
 
     <Fact>
@@ -99,6 +105,12 @@ Public Class EditJobsTests
         Ui.Click("Button19_Click")
         Assert.Equal(1, Gap().Split({"pushbacklabels"}, StringSplitOptions.None).Length - 1)
         Assert.Equal("pushbacklabels = Nose Right/Tail Left (LEFT)|Nose Left/Tail Right (RIGHT)", Line("pushbacklabels"))
+        ' An empty entry between two vehicle paths is dropped; the paths stay apart.
+        Open("Gate 1")
+        Dim v = Line("vehicleapproachpaths"), one = v.Substring(v.IndexOf("{"c))
+        SetGap(Gap().Replace(v, v.TrimEnd("]"c) & ",," & one))
+        Ui.Click("Button19_Click")
+        Assert.Equal(v.TrimEnd("]"c) & "," & one, Line("vehicleapproachpaths"))
     End Sub
 
     ''' <summary>Gate 1 in edit mode with its boarding route picked for the height chart.</summary>
