@@ -21,15 +21,15 @@ Partial Public Class Form1
         Dim maxi As Double = 0
         Select Case aa
             Case 0
-                If RadioButton1.Checked = False Then Exit Sub
+                If RadioButton1.Checked = False Then g.Dispose() : Exit Sub
                 q = InStr(gapa(curgap), "walkerwaypoints")
                 g1 = Color.Purple
             Case 1
-                If RadioButton2.Checked = False Then Exit Sub
+                If RadioButton2.Checked = False Then g.Dispose() : Exit Sub
                 g1 = Color.PaleTurquoise
                 q = InStr(gapa(curgap), "gerwaypoints =")
             Case 2
-                If RadioButton3.Checked = False Then Exit Sub
+                If RadioButton3.Checked = False Then g.Dispose() : Exit Sub
                 q = InStr(gapa(curgap), "waypoints_deb")
                 g1 = Color.Yellow
         End Select
@@ -41,7 +41,7 @@ Partial Public Class Form1
 
         ' The height list, the pixel lists and TextBox10 are already cleared here, so a profile
         ' without this key leaves an empty chart with no axes.
-        If q = 0 Then Exit Sub
+        If q = 0 Then g.Dispose() : Exit Sub
         line = get_line(q)
         Dim pen2 As New Pen(Brushes.DarkRed, 4)
         ' Element 0 is the text before the first "(", so the point loops start at index 1.
@@ -84,10 +84,10 @@ Partial Public Class Form1
         Dim textBrush As New SolidBrush(Color.Black)
 
         For i As Double = 0 To maxi
-            s = (PictureBox7.Height - ((i / maxi) * PictureBox7.Height) - bottomMargin)
+            s = (PictureBox7.Height - ((i / maxi) * graphHeight) - bottomMargin)
             Dim d1 As New Point(2, s)
             Dim d2 As New Point(5, s)
-            pen2 = New Pen(Color.Black, 1)
+            pen2.Dispose() : pen2 = New Pen(Color.Black, 1)
             If i Mod 5 = 0 Then
                 g.DrawLine(pen2, d1, d2)
                 ' The 0 label is lifted above its tick so it stays inside the picture.
@@ -113,9 +113,9 @@ Partial Public Class Form1
 
                 Dim p1 As New Point(aixc, s)
                 Dim p2 As New Point(bixc, e)
-                pen2 = New Pen(g1, 2)
+                pen2.Dispose() : pen2 = New Pen(g1, 2)
                 ' Segments that start at height 0 are drawn thicker.
-                If Heightt(j) = 0 Then pen2 = New Pen(g1, 3)
+                If Heightt(j) = 0 Then pen2.Dispose() : pen2 = New Pen(g1, 3)
                 g.DrawLine(pen2, p1, p2)
 
                 ' xc/yc keep the pixel position of every point in order. The first point is added
@@ -136,6 +136,7 @@ Partial Public Class Form1
             g.FillEllipse(textBrush, leftMargin, s - 3, 6, 6)
         End If
         PictureBox7.Invalidate()
+        pen2.Dispose() : yAxisBrush.Dispose() : yAxisFont.Dispose() : textBrush.Dispose() : pointBrush.Dispose() : g.Dispose()
         Exit Sub
 1:
         Resume Next
@@ -529,9 +530,9 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
-        ' Contains also matches "passengerentergatepos_deb", so a deboarding gate alone passes
+        ' " =" keeps "passengerentergatepos_deb" out, so a deboarding gate alone does not pass
         ' this check.
-        If gapa(curgap).Contains("passengerentergatepos") = False Then
+        If gapa(curgap).Contains("passengerentergatepos =") = False Then
             MsgBox("Add Boarding Gate")
         Else
             ' A height above 0 asks first. Yes unlocks TextBox9 and returns without drawing, and

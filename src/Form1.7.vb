@@ -477,6 +477,7 @@ l:
                 j = xc(i) - 7
                 k = yc(i) - 10
                 grph.DrawEllipse(pen, j, k, 20, 20)
+                grph.Dispose() : pen.Dispose()
                 PictureBox7.Invalidate()
                 ' Button25 uses chrtP to pick which point to change; -1 means no point is
                 ' selected.
