@@ -35,8 +35,7 @@ Partial Public Class Form1
         If draw_route = True Then MsgBox("Cancel route first") : Exit Sub
         zz = ComboBox1.SelectedIndex
 
-        ' With Resume Next, a failing statement is skipped and the next one runs; the Sub does
-        ' not stop.
+        ' A failing statement ends the Sub before anything is written.
         On Error GoTo ea
         Dim vcp As String
         vcp = get_vehic_line()
@@ -151,7 +150,7 @@ c3:
         set_sav(True)
         Exit Sub
 ea:
-        Resume Next
+        Exit Sub
     End Sub
 
     Public Sub replace_vehic(s As String)

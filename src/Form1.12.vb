@@ -108,8 +108,8 @@ Partial Public Class Form1
 
         marker_.Text = ""
         If s = "" Then Exit Sub
-        ' Any runtime error from here on skips only the failing statement and carries on, so a bad
-        ' record does not stop the rest of the rewrite.
+        ' Any runtime error from here on leaves the profile text as it was and redraws the map, so a
+        ' bad record is never half rewritten.
         On Error GoTo 99999
 
         ' The third character of the marker name picks the idl entry (A is 0, C is 2), and the
@@ -125,6 +125,8 @@ Partial Public Class Form1
         he = idl(co).Substring(0, ex) & "waypoints':["
 
         loc = InStr(idl(co), "'leaveWaypoints'")
+        ' Without a leave section the rest of the entry holds the waypoints and blv becomes empty.
+        If loc = 0 Then loc = Len(idl(co)) + 1
         s5 = Mid(idl(co), ex, loc - ex)
 
         blv = Mid(idl(co), loc)
@@ -230,7 +232,7 @@ Partial Public Class Form1
 
         Exit Sub
 99999:
-        Resume Next
+        update_map(False)
     End Sub
 
 End Class

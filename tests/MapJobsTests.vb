@@ -180,6 +180,39 @@ Public Class MapJobsTests
         Assert.Equal(3, Ov("vhoverlay").Markers.Count)
     End Sub
 
+    Shared Sub SetVehicles(l As String)
+        Ui.SetGap(Ui.Gap().Replace(Line("vehicleapproachpaths"), l))
+        Ui.Run(Sub()
+                   F.CheckBox21.Checked = True
+                   F.CheckBox25.Checked = False
+                   F.update_map(False)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub J14_DragAndDeleteKeepPathsOfVehicleWithoutLeaveSectionOrWithBadPoint()
+        Open("Gate 1")
+        Dim fuel = "vehicleapproachpaths = [{'id': 'Fuel Truck', 'appliesTo': ['FuelTruck'], 'conditions':{}, 'waypoints':[(46.50010,8.50060,-90.0,False),(46.50010,8.50030,-90.0,False),(46.50005,8.50012,-110.0,False)]"
+        ' No leave section: the moved point is written, the others kept, and an empty leave list added.
+        SetVehicles(fuel & "}]")
+        Drag(Ov("vhoverlay").Markers(1), 30, -20)
+        Dim l = Line("vehicleapproachpaths")
+        Assert.Equal(3, l.Split("("c).Length - 1)
+        Assert.DoesNotContain("(46.50010,8.50030,", l)
+        Assert.Contains("'leaveWaypoints':[]", l)
+        ' With no vehicle chosen, delete removes nothing.
+        Ui.Run(Sub() F.ComboBox1.SelectedIndex = -1)
+        Dim r = Ui.Post(Sub() Ui.Click("PictureBox13_Click"))
+        If Ui.Modal(2000) IsNot Nothing Then Ui.Answer("Yes")
+        Ui.Finish(r)
+        Assert.Equal(l, Line("vehicleapproachpaths"))
+        ' A point with one field: the drag leaves the entry as it was.
+        l = fuel.Replace("(46.50010,8.50030,-90.0,False)", "(46.50010)") & ", 'leaveWaypoints': []}]"
+        SetVehicles(l)
+        Drag(Ov("vhoverlay").Markers(0), 30, -20)
+        Assert.Equal(l, Line("vehicleapproachpaths"))
+    End Sub
+
     Shared Sub Tick(k As Boolean)
         Ui.Run(Sub()
                    F.CheckBox17.Checked = k
@@ -193,8 +226,10 @@ Public Class MapJobsTests
         Dim d = Path.GetDirectoryName(CStr(Ui.Field("curf")))
         Ui.Run(Sub() F.CheckBox17.Checked = True)
         Ui.Call("CheckBox17_MouseUp", Nothing, Nothing)
-        Assert.Equal(6, Ov("txoverlay").Routes.Count)
+        Assert.Equal(7, Ov("txoverlay").Routes.Count)
         Assert.Equal(New PointLatLng(46.4995, 8.4995), Ov("txoverlay").Routes(0).Points(0))
+        ' Degrees, minutes and seconds: south and west are negative.
+        Assert.Equal(-33.5125, CDbl(Ui.Call("convrt", "333045.00S", CByte(0))), 6)
         Ui.Run(Sub() F.CheckBox20.Checked = True)
         Ui.Call("CheckBox20_MouseUp", Nothing, Nothing)
         Dim circles = Ov("overlayPa").Markers.Cast(Of gsx.GMarkerCircle).ToList()
