@@ -174,13 +174,13 @@ Partial Public Class Form1
         txoverlay = New GMapOverlay("txoverlay")
         GMapControl1.Overlays.Add(txoverlay)
         ' Every piece after the first starts with one segment's fields; the loop below skips piece
-        ' 0, the last piece, and any piece without a vbCr.
+        ' 0 and any piece without a vbCr.
         Dim ar() As String = Split(aptx, vbLf & gr(1) & "|")
         Dim pts As New List(Of PointLatLng)
         ' loop taxiwas
         Dim ar2() As String
 
-        For rt = 1 To UBound(ar) - 1
+        For rt = 1 To UBound(ar)
             gg = InStr(ar(rt), vbCr)
             If gg > 0 Then
                 ar(rt) = ar(rt).Substring(0, gg - 1)
@@ -232,8 +232,8 @@ s:
         ' Degrees + minutes/60 + seconds/3600; with aa = 0, "513045.00N" gives 51 + 30/60 +
         ' 45/3600 = 51.5125, and with aa = 1, "0001530.00W" gives -0.258333.
         convrt = lg + mm / 60 + ss / 3600
-        ' Only a "W" anywhere in the text flips the sign.
-        If InStr(s1, "W") > 0 Then convrt *= -1
+        ' A "W" or "S" anywhere in the text flips the sign.
+        If InStr(s1, "W") > 0 Or InStr(s1, "S") > 0 Then convrt *= -1
         Exit Function
 errhan:
         Resume Next
