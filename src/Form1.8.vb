@@ -234,6 +234,8 @@ Partial Public Class Form1
         hon()
         Dim oStream As Object = CreateObject("ADODB.Stream")
         Application.DoEvents()
+        ' A request that fails or answers with an error status ends the check with nothing shown.
+        On Error Resume Next
         With whttp
             ' False makes the request synchronous. The DoEvents calls let the form repaint while
             ' it blocks.
@@ -243,6 +245,8 @@ Partial Public Class Form1
             Application.DoEvents()
             var = .responseText
         End With
+        If Err.Number <> 0 Or whttp.Status <> 200 Then hof() : Return loc
+        On Error GoTo 0
         ' Both versions are compared as numbers through dec_, not as text.
         If dec_(curvers) < dec_(var) Then
             res = MsgBox("Update is available:" & var & vbCrLf & vbCrLf & "Download update?", MsgBoxStyle.YesNo)

@@ -46,6 +46,11 @@ Public Class HelpJobsTests
             r = Ui.Post(Sub() Ui.Click("CheckForUpdateToolStripMenuItem_Click"))
             Assert.Contains("You have the latest version.", Ui.Answer("OK"))
             Ui.Finish(r)
+            ' A site that does not answer: nothing is offered and the program carries on.
+            File.Delete(Path.Combine(site, "gsxvrs"))
+            Ui.Click("CheckForUpdateToolStripMenuItem_Click")
+            Assert.Null(Ui.Modal(1000))
+            Assert.Equal(Cursors.Default, F.Cursor)
             ' The online search needs a four-letter ICAO.
             Ui.Run(Sub() F.TextBox13.Text = "EGL")
             r = Ui.Post(Sub() Ui.Click("Button23_Click"))
