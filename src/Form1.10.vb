@@ -375,8 +375,8 @@ ea:
         Dim k As Integer
         Dim s As String = ""
         Dim s1 As String = ""
-        ' Slot 0 also exits here, unlike the handlers that test for -1.
-        If curgap < 1 Then Exit Sub
+        ' Only -1, no slot selected, exits here.
+        If curgap < 0 Then Exit Sub
         On Error Resume Next
         s1 = "paththickness"
         Select Case aa

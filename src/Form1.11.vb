@@ -30,7 +30,7 @@ Partial Public Class Form1
             score = score + 2
         End If
         If InStr(gap, "this_parking") > 0 Then
-            score = 1
+            score = score + 1
         Else
             If aa = 1 Then
                 add16("this parking")

@@ -206,7 +206,9 @@ r1:
 
         pngf = Application.StartupPath & "\system\imgs\" & lwidth & "s.png"
         Dim b As Bitmap
+        b = PictureBox6.Image
         PictureBox6.Image = Bitmap.FromFile(Replace(pngf, "\", IO.Path.DirectorySeparatorChar))
+        If b IsNot Nothing Then b.Dispose()
 
 
         Dim od = Split(dat, "this_")
@@ -220,7 +222,9 @@ r1:
         s1 = New String("*", lwidth)
 
         pngf = Application.StartupPath & "\system\imgs\" & lwidth & "s.png"
+        b = PictureBox5.Image
         PictureBox5.Image = Bitmap.FromFile(Replace(pngf, "\", IO.Path.DirectorySeparatorChar))
+        If b IsNot Nothing Then b.Dispose()
         ' This is a bubble sort, descending by score. indcs is swapped in step with scre, so
         ' indcs(i) always names the entry whose score is scre(i), and the listing below relies on
         ' that pairing.
