@@ -206,8 +206,9 @@ ea:
         If xx = 0 Then get_vehic_line = "" : Exit Function
         get_vehic_line = Mid(gapa(curgap), xx)
         xx = InStr(get_vehic_line, vbNewLine)
-        ' Assumes vbNewLine follows the vehicleapproachpaths line. If it does not, xx is 0 and
-        ' Substring(0, -1) throws. The returned text excludes the line break.
+        ' A line last in the section, with no vbNewLine after it, runs to the end of the text.
+        ' The returned text excludes the line break.
+        If xx = 0 Then xx = Len(get_vehic_line) + 1
         get_vehic_line = get_vehic_line.Substring(0, xx - 1)
     End Function
 

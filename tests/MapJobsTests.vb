@@ -192,6 +192,11 @@ Public Class MapJobsTests
     <Fact>
     Public Sub J14_DragAndDeleteKeepPathsOfVehicleWithoutLeaveSectionOrWithBadPoint()
         Open("Gate 1")
+        ' Last in the stand, with no line break after it, the line is still read.
+        Dim v = Line("vehicleapproachpaths")
+        Ui.SetGap(Ui.Gap().Replace(v & vbCrLf, "").TrimEnd() & vbCrLf & v)
+        SetVehicles(v)
+        Assert.Equal(3, Ov("vhoverlay").Markers.Count)
         Dim fuel = "vehicleapproachpaths = [{'id': 'Fuel Truck', 'appliesTo': ['FuelTruck'], 'conditions':{}, 'waypoints':[(46.50010,8.50060,-90.0,False),(46.50010,8.50030,-90.0,False),(46.50005,8.50012,-110.0,False)]"
         ' No leave section: the moved point is written, the others kept, and an empty leave list added.
         SetVehicles(fuel & "}]")
