@@ -35,8 +35,7 @@ Partial Public Class Form1
         If draw_route = True Then MsgBox("Cancel route first") : Exit Sub
         zz = ComboBox1.SelectedIndex
 
-        ' With Resume Next, a failing statement is skipped and the next one runs; the Sub does
-        ' not stop.
+        ' A failing statement ends the Sub before anything is written.
         On Error GoTo ea
         Dim vcp As String
         vcp = get_vehic_line()
@@ -151,7 +150,7 @@ c3:
         set_sav(True)
         Exit Sub
 ea:
-        Resume Next
+        Exit Sub
     End Sub
 
     Public Sub replace_vehic(s As String)
@@ -207,8 +206,9 @@ ea:
         If xx = 0 Then get_vehic_line = "" : Exit Function
         get_vehic_line = Mid(gapa(curgap), xx)
         xx = InStr(get_vehic_line, vbNewLine)
-        ' Assumes vbNewLine follows the vehicleapproachpaths line. If it does not, xx is 0 and
-        ' Substring(0, -1) throws. The returned text excludes the line break.
+        ' A line last in the section, with no vbNewLine after it, runs to the end of the text.
+        ' The returned text excludes the line break.
+        If xx = 0 Then xx = Len(get_vehic_line) + 1
         get_vehic_line = get_vehic_line.Substring(0, xx - 1)
     End Function
 
@@ -376,8 +376,8 @@ ea:
         Dim k As Integer
         Dim s As String = ""
         Dim s1 As String = ""
-        ' Slot 0 also exits here, unlike the handlers that test for -1.
-        If curgap < 1 Then Exit Sub
+        ' Only -1, no slot selected, exits here.
+        If curgap < 0 Then Exit Sub
         On Error Resume Next
         s1 = "paththickness"
         Select Case aa
