@@ -107,7 +107,7 @@ err_:
         If aa = -1 Then clear_lists()
         ListBox3.Items.Clear()
 
-        If Dir(pthgsx & "\", vbDirectory) = "" Then MsgBox("Cannot find " & pthgsx)
+        If Dir(pthgsx & "\", vbDirectory) = "" Then MsgBox("Cannot find " & pthgsx) : Exit Sub
 
         Dim entries As String() = Directory.GetFiles(pthgsx)
 
@@ -119,7 +119,7 @@ err_:
             d = Path.GetFileName(entry)
             ' The first four characters are uppercased and the rest are kept. For example,
             ' "abcd_x.ini" becomes "ABCD_x.ini".
-            d = d.Substring(0, 4).ToUpper & Mid(d, 5)
+            d = UCase(Mid(d, 1, 4)) & Mid(d, 5)
             ' An .ini file with a .py file of the same name beside it gets a "^" marker, and the
             ' .py name is collected in s.
             f = Replace(entry, ".ini", ".py")

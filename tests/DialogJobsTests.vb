@@ -26,6 +26,7 @@ Public Class DialogJobsTests
         Dim d2 = Path.Combine(d, "other")
         Directory.CreateDirectory(d2)
         File.Copy(Path.Combine(d, "ZZZA.ini"), Path.Combine(d2, "ZZZB.ini"))
+        File.WriteAllText(Path.Combine(d2, "ab"), "")
         InDialog("SettingsToolStripMenuItem2_Click", Sub(x) CType(x, gsx.Form2).TextBox1.Text = d2, "OK")
         Assert.Equal(d2, gsx.Module2.pthgsx)
         Assert.Equal({"ZZZB.ini"}, F.ListBox3.Items.Cast(Of String).ToArray())
@@ -36,6 +37,14 @@ Public Class DialogJobsTests
         gsx.Module2.pthgsx = ""
         Ui.Call("loaddat")
         Assert.Equal(d2, gsx.Module2.pthgsx)
+        ' A folder that does not exist is reported and lists nothing.
+        Dim r = Ui.Post(Sub() Ui.Click("SettingsToolStripMenuItem2_Click"))
+        Dim dl = Ui.Modal()
+        dl.Invoke(Sub() CType(dl, gsx.Form2).TextBox1.Text = Path.Combine(d, "gone"))
+        Ui.Answer("OK")
+        Assert.Contains("Cannot find", Ui.Answer(""))
+        Ui.Finish(r)
+        Assert.Empty(F.ListBox3.Items)
     End Sub
 
     <Fact>
