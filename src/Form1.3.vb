@@ -46,8 +46,8 @@ Partial Public Class Form1
                         ' A bracketed value with only one item is skipped.
                         If UBound(itms) = 0 Then GoTo v8
                         If dec_(itms(1)) = 0 Or dec_(itms(0)) = 0 Then GoTo v8
-                        cury = itms(0)
-                        curx = itms(1)
+                        cury = dec_(itms(0))
+                        curx = dec_(itms(1))
                         vz = -1
                         Exit For ' take only 1st pos
                     End If
@@ -61,8 +61,8 @@ v8:
             If pos <> "" Then
                 lins = Split(pos, "(")
                 ff = Split(lins(1), ",")
-                cury = ff(0)
-                curx = ff(1)
+                cury = dec_(ff(0))
+                curx = dec_(ff(1))
                 vz = -1
             End If
         End If
@@ -129,6 +129,7 @@ v:
         End If
         If tz = 0 Then
             tz = check_pos_loc()
+            curpy = cury : curpx = curx
         Else
             s3 = get_line(tz)
             s3 = Trim(s3)
@@ -142,7 +143,7 @@ v:
             If UBound(itms) > 1 Then
                 ' (nocir = -1) is True, and True times 180 gives -180, so the heading gains 180
                 ' only for nocir keys. For example, heading 270 gives 450 Mod 360 = 90.
-                e = dec_(itms(2) - (nocir = -1) * 180) Mod 360
+                e = (dec_(itms(2)) - (nocir = -1) * 180) Mod 360
                 ' The yellow dashed heading line ends 0.1 km (100 m) from the stand point.
                 e = GetNewCoordinates(dec_(curpy), dec_(curpx), dec_(e), 0.1)
                 itms = Split(e, ",")
@@ -274,9 +275,9 @@ v:      MsgBox(ErrorToString())
         ' Removes the stray carriage return left in front of a header.
         If InStr(s2, vbLf & vbCr & "[") > 0 Then s2 = Replace(s2, vbLf & vbCr & "[", vbLf & "[")
         If s2 = "" Then MsgBox("Not saved") : Exit Sub
-        ' dat is updated before writing, so it matches the file.
+        ' dat is updated before writing, so it matches the file once written.
         dat = s2
-        savetext(f, s2)
+        If savetext(f, s2) = False Then Exit Sub
         set_sav(False)
         MsgBox("Profile saved" & vbCrLf & vbCrLf & "(Restart Couatl)")
         Exit Sub

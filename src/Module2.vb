@@ -140,15 +140,16 @@ Module Module2
 
         End Try
     End Function
-    Public Sub savetext(ByVal f As String, ByVal s3 As String)
+    Public Function savetext(ByVal f As String, ByVal s3 As String) As Boolean
         Try
             Dim s As New StreamWriter(f)
             s.Write(s3)
             s.Close()
+            savetext = True
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
-    End Sub
+    End Function
     ''' <summary>
     ''' An empty path is ignored, errors are swallowed, and a missing file is created.
     ''' </summary>

@@ -123,6 +123,31 @@ Public Class BrowseJobsTests
     End Sub
 
     <Fact>
+    Public Sub J4_StandWithOnlyRouteCoordinatesIsPlacedByThemOnCommaDecimalSystem()
+        Folder()
+        Open("ZZZB.ini")
+        Ui.Run(Sub()
+                   F.CheckBox19.Checked = True : F.CheckBox14.Checked = False
+                   F.ListBox8.SelectedIndex = F.ListBox8.Items.IndexOf("ramp 1")
+               End Sub)
+        ' The program's steps run with the culture of the thread that calls them.
+        Dim c = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Ui.Call("ListBox8_MouseDown", Nothing, Nothing)
+            Ui.SetGap("ramp 1]" & vbCrLf & "maxwingspan = 20" & vbCrLf & "passengerwaypoints = [(46.49700,8.49850,0.0)]" & vbCrLf)
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            gsx.Module2.dcm = True
+            Assert.True(CBool(Ui.Call("check_pos_loc")))
+            Assert.Equal(46.497, CDbl(Ui.Field("cury")), 5)
+            Assert.Equal(8.4985, CDbl(Ui.Field("curx")), 5)
+        Finally
+            gsx.Module2.dcm = False
+            Threading.Thread.CurrentThread.CurrentCulture = c
+            Ui.Run(Sub() F.CheckBox19.Checked = False)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub J4_CheckIniFindsDuplicateAndMissingKeys()
         Folder()
         Open("ZZZA.ini")

@@ -55,6 +55,22 @@ Public Class SaveMapExitTests
     End Sub
 
     <Fact>
+    Public Sub J16_FailedWriteIsNotReportedSavedAndStaysUnsaved()
+        Dim p = Open()
+        Edit()
+        Dim r = Ui.Post(Sub() Ui.Call("save_ini", Path.Combine(Path.GetDirectoryName(p), "gone", "ZZZA.ini")))
+        Dim t = ""
+        While Ui.Modal(1500) IsNot Nothing
+            t &= Ui.Answer("") & "|"
+        End While
+        Ui.Finish(r)
+        Assert.DoesNotContain("Profile saved", t)
+        Assert.True(CBool(Ui.Field("sav")))
+        Assert.EndsWith("ZZZA.ini*", Title())
+        Ui.SetField("sav", False)
+    End Sub
+
+    <Fact>
     Public Sub J16_SaveRefusedOnCodeProblem_SaveAsAndSwitchPrompt()
         Dim p = Open()
         Dim before = File.ReadAllText(p)
