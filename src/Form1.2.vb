@@ -122,7 +122,7 @@ err_:
             d = UCase(Mid(d, 1, 4)) & Mid(d, 5)
             ' An .ini file with a .py file of the same name beside it gets a "^" marker, and the
             ' .py name is collected in s.
-            f = Replace(entry, ".ini", ".py")
+            f = Replace(entry, ".ini", ".py", , , CompareMethod.Text)
             If Dir(f) <> "" Then
                 marker = "^"
                 s = s & ftrim(f) & vbLf
@@ -132,7 +132,7 @@ err_:
 
             If InStr(LCase(entry), ".ini") > 0 Then
                 ListBox3.Items.Add(d & marker)
-                If d = t Then ListBox3.SelectedIndex = ii
+                If d = Replace(Replace(t, "^", ""), "~", "") Then ListBox3.SelectedIndex = ii
                 ' ii counts only the .ini files added, so it stays equal to their index in
                 ' ListBox3.
                 ii = ii + 1
@@ -272,9 +272,11 @@ ee:
         'V2.30 add replace
         dat = Replace(dat, "parkingsystem = 1", "parkingsystem = Marshaller")
         ' The numeric parking-system codes are rewritten as names before the split. The 2 and 3
-        ' forms only match when followed by a space.
+        ' forms only match when followed by a space or the line end.
         dat = Replace(dat, "parkingsystem = 3 ", "parkingsystem = SafeDockTS24Screen")
         dat = Replace(dat, "parkingsystem = 2 ", "parkingsystem = VgdsDeIceWall_green")
+        dat = Replace(dat, "parkingsystem = 3" & vbCr, "parkingsystem = SafeDockTS24Screen" & vbCr)
+        dat = Replace(dat, "parkingsystem = 2" & vbCr, "parkingsystem = VgdsDeIceWall_green" & vbCr)
 
         ' Each element is one section with its leading "[" removed. Element 0 holds the text
         ' before the first header.
@@ -552,7 +554,9 @@ ee:
 
     Sub chk_chart()
         Dim j As Byte
+        Dim oldimg As Image = PictureBox7.Image
         PictureBox7.Image = New Bitmap(PictureBox7.Width, PictureBox7.Height)
+        If oldimg IsNot Nothing Then oldimg.Dispose()
 
         On Error GoTo ee
         Dim g As Graphics = Graphics.FromImage(bmp1)
@@ -565,6 +569,7 @@ ee:
         get_path_width(j)
 
         g.Clear(Color.FromArgb(237, 233, 233))
+        g.Dispose()
         PictureBox7.Invalidate()
 
         ' The chart is cleared, but nothing is plotted until a slot is selected.

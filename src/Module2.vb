@@ -184,7 +184,7 @@ Module Module2
         Else
             Dim s2 As String
             s2 = ss
-            ftrim = Replace(s2, s1, "")
+            ftrim = Left(s2, Len(s2) - Len(s1))
         End If
     End Function
     Public tabs As Integer
