@@ -11,8 +11,8 @@ Partial Public Class Form1
         Dim angl As String = ""
         Dim ms As String = Label4.Text
 
-        ' Any failing statement is skipped and the next one runs, so a coordinate text with one
-        ' value leaves ar1 at its previous value.
+        ' Any failing statement is skipped and the next one runs; a coordinate text that does not
+        ' give two numbers leaves ar0 or ar1 NaN and the sub returns without plotting.
         On Error GoTo yy1
 
         Call remove_arw()   ''fixes doubled up arrows
@@ -38,8 +38,10 @@ Partial Public Class Form1
                     angl = Replace(angl, " ", ",")
                 End If
                 ar = Split(angl, ",")
+                ar0 = Double.NaN : ar1 = Double.NaN
                 ar0 = dec_(ar(0))
                 ar1 = dec_(ar(1))
+                If Double.IsNaN(ar0 + ar1) Then Exit Sub
             Else
                 ListBox17.Items.Add(ms & " " & Trim(TextBox9.Text))
                 ' Checks run in order and later matches override earlier ones, so "vehic" wins
@@ -71,8 +73,10 @@ Partial Public Class Form1
             ' key.
             If InStr(marker_.Text, "=") = 0 Then marker_.Text = marker_.Text & " = "
             ar = Split(angl, ",")
+            ar0 = Double.NaN : ar1 = Double.NaN
             ar0 = dec_(ar(0))
             ar1 = dec_(ar(1))
+            If Double.IsNaN(ar0 + ar1) Then Exit Sub
             ' Gatepos is stored as "(lat,lon,0.0)"; other items as "lat lon 0.0".
             If InStr(marker_.Text, "gatepos") > 0 Then
                 add_gap(marker_.Text & "(" & nocoms(ar0) & "," & nocoms(ar1) & ",0.0)")
@@ -141,6 +145,7 @@ Partial Public Class Form1
         matrix.RotateAt(arwang, New PointF(orgImg.Width / 2, orgImg.Height / 2))
         imgG.Transform = matrix
         imgG.DrawImage(orgImg, 0, 0)
+        imgG.Dispose() : orgImg.Dispose()
 
         Dim icon As Bitmap = newImg
         ' Create a new marker with the icon.
@@ -260,7 +265,7 @@ yy1:
             Else
                 If InStr(gapa(curgap), "nopassengerbus = 0") > 0 Then
                     MsgBox("Bus disabled")
-                    byy = Replace(gapa(curgap), "nopassengerbus = 0", "nopassengerbus = 1")
+                    gapa(curgap) = Replace(gapa(curgap), "nopassengerbus = 0", "nopassengerbus = 1")
                 End If
             End If
         End If
@@ -278,14 +283,14 @@ yy1:
         ab = InStr(gapa(curgap), s3)  ''pushbackenable =
 
         tstr = Trim(TextBox4.Text)           ''array from map
-        If InStr(lsgp, "gatepos") = 0 Then
+        If InStr(s3, "gatepos") = 0 Then
             tstr = Replace(tstr, ",", " ")
             ' TextBox8 is overwritten with the normalised heading before it is written into the
             ' line.
             TextBox8.Text = get_ang()
             llp = s3 + " = " + tstr + " " + TextBox8.Text
         Else
-            llp = s3 + " = " + tstr + "," + Trim(TextBox8.Text)
+            llp = s3 + " = (" + Replace(tstr, " ", ",") + "," + Trim(TextBox8.Text) + ")"
         End If
 
         ' Adds the line when the key is absent, otherwise replaces the existing line.
@@ -388,7 +393,7 @@ yy1:
                     ' TextBox8.
                     s5 = type & " = " & ar(0) & " " & ar(1) & " " & Trim(TextBox8.Text)
                 Else
-                    s5 = s4
+                    s5 = type & " = " & s4
                 End If
             End If
 
@@ -434,8 +439,8 @@ ex:
         ' Items with only coordinates go through apply_obj; pushback routes have their own
         ' handler.
         If draw_route = False Then
-            If Trim(TextBox4.Text) = "" Then MsgBox("Object Cancelled") : Button15.Visible = False : Call set_orange(False) : Exit Sub
-            If llp2 = "" Then MsgBox("Object Cancelled") : Button15.Visible = False : Call set_orange(False) : Exit Sub
+            If UBound(Split(Trim(Replace(TextBox4.Text, ",", " ")))) < 1 Then MsgBox("Object Cancelled") : Button15.Visible = False : Call set_orange(False) : Exit Sub
+            If Trim(llp2) = "" Then MsgBox("Object Cancelled") : Button15.Visible = False : Call set_orange(False) : Exit Sub
             Call apply_obj(llp2)
             Exit Sub    ''end of items that just have co-ordinates
         Else

@@ -99,6 +99,36 @@ Public Class MapJobsTests
     End Sub
 
     <Fact>
+    Public Sub J8_ApplyGateAndHeightModeKeepTheLineFormat()
+        Open("Gate 1")
+        Ui.Click("PictureBox3_Click")
+        ' The boarding gate applied from its box keeps the "(lat,lng,height)" form.
+        Ui.Click("Button21_Click")
+        Ui.Run(Sub() F.TextBox8.Text = "3.5")
+        Ui.Click("Button4_Click_1")
+        Assert.Equal("passengerentergatepos = (46.49990,8.49975,3.5)", Line("passengerentergatepos"))
+        ' After the gate's marker (height mode), another item applied keeps its key.
+        EditJobsTests.ClickMarker("passengerentergatepos")
+        Ui.Run(Sub() F.ListBox6.SelectedIndex = F.ListBox6.Items.IndexOf("pushback tug"))
+        Ui.Call("ListBox6_MouseUp", Nothing, Nothing)
+        Ui.Click("Button4_Click_1")
+        Assert.Equal("pushback_pos = (46.50020,8.50000,180)", Line("pushback_pos"))
+    End Sub
+
+    <Fact>
+    Public Sub J8_SingleCoordinateIsNeitherPlottedNorApplied()
+        Open("Gate 2")
+        Ui.Click("PictureBox3_Click")
+        Dim had = Line("stairs_front_pos")
+        Ui.Run(Sub() F.ListBox11.SelectedIndex = F.ListBox11.Items.IndexOf("Stairs front"))
+        Ui.Run(Sub() F.TextBox4.Text = "46.5")
+        Ui.Click("Button6_Click")
+        Assert.Empty(Ov("overlayarw").Markers)
+        Assert.Equal("Object Cancelled", Ask(Sub() Ui.Click("Button4_Click_1")))
+        Assert.Equal(had, Line("stairs_front_pos"))
+    End Sub
+
+    <Fact>
     Public Sub J9_DrawAndApplyLeftPushbackRoute()
         Open("Gate 2")
         Assert.DoesNotContain("pushbackleft", Gap())
