@@ -226,8 +226,7 @@ Partial Public Class Form1
             Next
         End If
 
-        ' ch is reset so that the first pass of the bridge loop below looks up the name without a
-        ' number.
+        ' The name without a number is read here; the bridge loop below reads the numbered ones.
         ch = ""
         pos = "jetway_bridge_pos"
         b = InStr(gapa(curgap), pos, CompareMethod.Binary)
@@ -250,7 +249,7 @@ Partial Public Class Form1
             rst &= "£" & pstr & "," & pos
         End If
 
-        For a = 1 To 5
+        For a = 2 To 5
             If a > 1 Then ch = a
             pos = "jetway_bridge" & ch & "_pos"
             b = InStr(gapa(curgap), pos, CompareMethod.Binary)
@@ -309,6 +308,9 @@ Partial Public Class Form1
                     End If
                     If InStr(spl(b), "blue4") > 0 Then
                         mrb4.Add(Tuple.Create(lat, lon, hdg))
+                    End If
+                    If InStr(spl(b), "blue5") > 0 Then
+                        mrb5.Add(Tuple.Create(lat, lon, hdg))
                     End If
                 End If
 
@@ -378,7 +380,7 @@ Partial Public Class Form1
             If mrb5.Count > 1 Then
                 For Each mrk As Tuple(Of Double, Double, Double) In mrb5
                     rttmp &= mrk.Item1 & "/" & mrk.Item2
-                    routeb4.Add(New PointLatLng(mrk.Item1, mrk.Item2))
+                    routeb5.Add(New PointLatLng(mrk.Item1, mrk.Item2))
                     a += 1
                 Next
             End If
@@ -415,6 +417,7 @@ Partial Public Class Form1
             plroverlay.Routes.Add(routeObj2)
             plroverlay.Routes.Add(routeObj3)
             plroverlay.Routes.Add(routeObj4)
+            plroverlay.Routes.Add(routeObj5)
 
         End If
 
@@ -508,6 +511,7 @@ Partial Public Class Form1
                     myplanemx.RotateAt(plang, New PointF(myplaneimage.Width / 2, myplaneimage.Height / 2))
                     myplanerotatedGraphics.Transform = myplanemx
                     myplanerotatedGraphics.DrawImage(myplaneimage, 0, 0)
+                    myplanerotatedGraphics.Dispose() : myplanemx.Dispose()
 
                     Dim resizedImage As Bitmap
                     resizedImage = myplaneresizedBitmap

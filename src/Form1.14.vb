@@ -105,6 +105,7 @@ Partial Public Class Form1
                     ss = ""
                     For a = 0 To UBound(sa)
                         sa(a) = Replace(sa(a), ")", "")
+                        sa(a) = Replace(sa(a), ",", ".")
                         ss += sa(a)
                         If a < UBound(sa) Then
                             ss += ","
@@ -458,6 +459,7 @@ are:
 
             ' Draw the original image onto the new bitmap, maintaining aspect ratio
             gfx.DrawImage(originalImage, 0, 0)
+            gfx.Dispose() : originalImage.Dispose()
 
             Dim bmp = newBitmap
             Dim position As New PointLatLng(ove0, ove1)
