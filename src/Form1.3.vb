@@ -243,10 +243,10 @@ v:      MsgBox(ErrorToString())
         End If
     End Function
 
-    Public Sub save_ini(ByVal f As Object)
+    Public Function save_ini(ByVal f As Object) As Boolean
         Dim a$ = "", k As Integer, s2 As String = ""
         On Error GoTo v
-        If nosav = -1 Then MsgBox("Profile cannot be saved") : Exit Sub
+        If nosav = -1 Then MsgBox("Profile cannot be saved") : Exit Function
         ' Pending route or rotation edits are applied before the sections are joined, so they are
         ' included in the save. 6 is the Yes result.
         If draw_route = -1 Then
@@ -261,7 +261,7 @@ v:      MsgBox(ErrorToString())
                 arrow = 0
             End If
         End If
-        If curgap <> -1 AndAlso bus_active(True) = -1 Then MsgBox("profile not saved") : Exit Sub
+        If curgap <> -1 AndAlso bus_active(True) = -1 Then MsgBox("profile not saved") : Exit Function
         For k = 0 To UBound(gapa)
             If gapa(k) <> "" Then
                 ' Puts back the "[" taken off each section.
@@ -274,16 +274,17 @@ v:      MsgBox(ErrorToString())
         Next
         ' Removes the stray carriage return left in front of a header.
         If InStr(s2, vbLf & vbCr & "[") > 0 Then s2 = Replace(s2, vbLf & vbCr & "[", vbLf & "[")
-        If s2 = "" Then MsgBox("Not saved") : Exit Sub
+        If s2 = "" Then MsgBox("Not saved") : Exit Function
         ' dat is updated before writing, so it matches the file once written.
         dat = s2
-        If savetext(f, s2) = False Then Exit Sub
+        If savetext(f, s2) = False Then Exit Function
         set_sav(False)
+        save_ini = True
         MsgBox("Profile saved" & vbCrLf & vbCrLf & "(Restart Couatl)")
-        Exit Sub
+        Exit Function
 v:      MsgBox(ErrorToString())
         Resume Next
-    End Sub
+    End Function
     Public Function ftrim(ByVal s1 As String) As String
         ' Both separators are accepted. A path ending in a separator returns "".
         s1 = Replace(s1, "/", "\")

@@ -175,7 +175,7 @@ Partial Public Class Form1
             Exit Sub
         End If
         Dim var As String = curf
-        save_ini(var)
+        If save_ini(var) = False Then Exit Sub
         set_sav(False)
     End Sub
 

@@ -58,7 +58,9 @@ Public Class SaveMapExitTests
     Public Sub J16_FailedWriteIsNotReportedSavedAndStaysUnsaved()
         Dim p = Open()
         Edit()
-        Dim r = Ui.Post(Sub() Ui.Call("save_ini", Path.Combine(Path.GetDirectoryName(p), "gone", "ZZZA.ini")))
+        ' The save button names a file in a folder that is gone, so the write fails.
+        Ui.SetField("curf", Path.Combine(Path.GetDirectoryName(p), "gone", "ZZZA.ini"))
+        Dim r = Ui.Post(Sub() Ui.Click("Button24_Click"))
         Dim t = ""
         While Ui.Modal(1500) IsNot Nothing
             t &= Ui.Answer("") & "|"
@@ -67,6 +69,7 @@ Public Class SaveMapExitTests
         Assert.DoesNotContain("Profile saved", t)
         Assert.True(CBool(Ui.Field("sav")))
         Assert.EndsWith("ZZZA.ini*", Title())
+        Ui.SetField("curf", p)
         Ui.SetField("sav", False)
     End Sub
 
