@@ -223,14 +223,15 @@ are:
         wl += "]"
 
         If CheckBox24.Checked = False Then
-            ' The entry must contain both "waypoints" and "leave". The text after the new list is
-            ' kept from "leave" onward.
+            ' The entry must contain "waypoints". The text after the new list is kept from "leave"
+            ' onward.
             i = InStr(idl(ib), "waypoints")
             s1 = idl(ib).Substring(0, i - 1)
 
             i = InStr(idl(ib), "leave")
-            nwl = Mid(idl(ib), i)
-            idl(ib) = s1 + "waypoints':[" + wl + ",'" + nwl
+            ' Without a leave section, the text after the old list's "]" follows the new list.
+            If i = 0 Then nwl = Mid(idl(ib), InStr(Len(s1) + 1, idl(ib), "]") + 1) Else nwl = ",'" + Mid(idl(ib), i)
+            idl(ib) = s1 + "waypoints':[" + wl + nwl
         Else
             i = InStr(idl(ib), "leave")
             s1 = idl(ib).Substring(0, i - 1)

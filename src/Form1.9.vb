@@ -16,7 +16,7 @@ Partial Public Class Form1
         cod = curf
         ' The script is looked for beside the .ini under the same name; if Dir finds nothing the
         ' user picks one.
-        cod = Replace(cod, ".ini", ".py")
+        cod = Replace(cod, ".ini", ".py", , , CompareMethod.Text)
         Dim ret As Long, f As String
         Dim prefix As String = ftrim(curf)
         prefix = prefix.Substring(0, 4)

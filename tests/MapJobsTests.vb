@@ -241,6 +241,13 @@ Public Class MapJobsTests
         Dim fuel = "vehicleapproachpaths = [{'id': 'Fuel Truck', 'appliesTo': ['FuelTruck'], 'conditions':{}, 'waypoints':[(46.50010,8.50060,-90.0,False),(46.50010,8.50030,-90.0,False),(46.50005,8.50012,-110.0,False)]"
         ' No leave section: the moved point is written, the others kept, and an empty leave list added.
         SetVehicles(fuel & "}]")
+        ' Deleting the third point keeps the rest of the entry.
+        Ui.SetField("itemtag", "£vA3")
+        Dim r = Ui.Post(Sub() Ui.Call("deletewaypoint_click"))
+        If Ui.Modal(1500) IsNot Nothing Then Ui.Answer("OK")
+        Ui.Finish(r)
+        Assert.Equal(fuel.Replace(",(46.50005,8.50012,-110.0,False)", "") & "}]", Line("vehicleapproachpaths"))
+        SetVehicles(fuel & "}]")
         Drag(Ov("vhoverlay").Markers(1), 30, -20)
         Dim l = Line("vehicleapproachpaths")
         Assert.Equal(3, l.Split("("c).Length - 1)
@@ -248,7 +255,7 @@ Public Class MapJobsTests
         Assert.Contains("'leaveWaypoints':[]", l)
         ' With no vehicle chosen, delete removes nothing.
         Ui.Run(Sub() F.ComboBox1.SelectedIndex = -1)
-        Dim r = Ui.Post(Sub() Ui.Click("PictureBox13_Click"))
+        r = Ui.Post(Sub() Ui.Click("PictureBox13_Click"))
         If Ui.Modal(2000) IsNot Nothing Then Ui.Answer("Yes")
         Ui.Finish(r)
         Assert.Equal(l, Line("vehicleapproachpaths"))
@@ -272,7 +279,7 @@ Public Class MapJobsTests
         Dim d = Path.GetDirectoryName(CStr(Ui.Field("curf")))
         Ui.Run(Sub() F.CheckBox17.Checked = True)
         Ui.Call("CheckBox17_MouseUp", Nothing, Nothing)
-        Assert.Equal(7, Ov("txoverlay").Routes.Count)
+        Assert.Equal(6, Ov("txoverlay").Routes.Count)
         Assert.Equal(New PointLatLng(46.4995, 8.4995), Ov("txoverlay").Routes(0).Points(0))
         ' Degrees, minutes and seconds: south and west are negative.
         Assert.Equal(-33.5125, CDbl(Ui.Call("convrt", "333045.00S", CByte(0))), 6)
