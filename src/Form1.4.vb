@@ -319,7 +319,7 @@ ending:
             End If
             retp = InStr(gapa(t), "pushbacklabels")
             If retp > 0 Then
-                st12 = CStr(Mid(grn, retp + 1))
+                st12 = CStr(Mid(gapa(t), retp + 1))
 
                 ret = InStr(st12, vbLf)
                 If ret > 0 Then

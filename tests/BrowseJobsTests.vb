@@ -49,6 +49,8 @@ Public Class BrowseJobsTests
         Dim d = Folder(True)
         Ui.Run(Sub() F.PictureBox5.Image = Nothing)
         Open("ZZZA.ini^")
+        ' Gate 1's pushback labels are read for its parking position.
+        Assert.Contains(", Nose Right/Tail Left (LEFT)|Nose Left/Tail Right (RIGHT)", CStr(Ui.Field("gatew")))
         gsx.Module2.msg(5) = 0
         Dim r = Ui.Post(Sub() Ui.Call("ListBox3_MouseUp", Nothing, Nothing))
         Assert.Contains("Profile includes a .py file", Ui.Answer(""))
