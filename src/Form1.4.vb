@@ -458,7 +458,7 @@ ending:
 
     End Sub
     Private Sub ClearCacheToolStripMenuItem_Click(sender As Object, e As EventArgs)
-        Dim cacheDir As String = "C\temp\cache\TileDBv5\en\"
+        Dim cacheDir As String = GMapControl1.CacheLocation & "\TileDBv5\en\"
         For Each filePath As String In Directory.GetFiles(cacheDir)
             ' A file that cannot be deleted is skipped and the loop continues; DoEvents keeps the
             ' window responsive meanwhile.

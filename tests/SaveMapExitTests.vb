@@ -199,6 +199,16 @@ Public Class SaveMapExitTests
     End Sub
 
     <Fact>
+    Public Sub J21_ClearCacheEmptiesTheMapTileCache()
+        Ui.Start()
+        Dim c = F.GMapControl1.CacheLocation & "\TileDBv5\en"
+        Directory.CreateDirectory(c)
+        File.WriteAllText(c & "\Data.gmdb", "x")
+        Ui.Click("ClearCacheToolStripMenuItem_Click")
+        Assert.Empty(Directory.GetFiles(c))
+    End Sub
+
+    <Fact>
     Public Sub J26_ExitAsksToSaveAndWritesSettings()
         Dim p = Open()
         Dim d = Path.GetDirectoryName(p)
