@@ -461,7 +461,7 @@ L0:
                 End If
             End If
 
-            apprt = Split(prk, "|" & CStr(iap) & "|")
+            If ppp > 0 Then apprt = Split(prk, "|" & CStr(iap) & "|")
             ListBox1.Items.Clear()
 
             c = "[general]" & vbCrLf

@@ -102,6 +102,21 @@ Public Class DialogJobsTests
         InDialog("NewFromICAOToolStripMenuItem_Click", Sub(x) Return, "Cancel")
         Assert.Equal("", gsx.Module2.tmpicao)
         Assert.Equal(n, Directory.GetFiles(d).Length)
+        ' Parking data whose airport id starts the line.
+        File.Delete(Path.Combine(d, "ZZZA-gsxmap.ini"))
+        Ui.SetField("prk", "x" & vbCrLf & "9001|M|G|7||36|180|1|8.50000|46.50000" & vbCrLf)
+        r = Ui.Post(Sub() Ui.Click("NewFromICAOToolStripMenuItem_Click"))
+        Try
+            dl = Ui.Modal()
+            dl.Invoke(Sub() CType(dl, gsx.Form3).TextBox1.Text = "ZZZA")
+            Ui.Answer("OK")
+            Ui.Answer("Save")
+            Assert.Contains("non navdata", Ui.Answer("OK"))
+        Finally
+            Ui.SetField("prk", "")
+            Ui.Finish(r)
+        End Try
+        Assert.Contains("[gate 7]" & vbCrLf & "maxwingspan = 36", File.ReadAllText(Path.Combine(d, "ZZZA-gsxmap.ini")))
     End Sub
 
     <Fact>
