@@ -97,7 +97,7 @@ Partial Public Class Form1
                 circle_selected(CStr(item.Tag), item.Position.Lat, item.Position.Lng)
                 GMapControl1.Refresh()
                 chrtP = dec_(vv1(1))
-                If xc.Count > chrtP - 1 Then
+                If xc.Count > chrtP Then
 
                     chk_chart()
                     Dim x As Integer = xc(chrtP) - 7
@@ -109,6 +109,7 @@ Partial Public Class Form1
                     PictureBox7.Invalidate()
                     isRealDrag = False
                 End If
+                gr.Dispose() : blackPen.Dispose()
                 ' Set after the chart is redrawn, which fills the box with the route's highest value.
                 TextBox10.Text = vv1(2)
                 Exit Sub

@@ -364,6 +364,7 @@ L0:
         PictureBox7.Width = Panel2.Width - PictureBox7.Left - 40
         PictureBox7.Invalidate()
         ' Reallocated at the new size before chk_chart redraws into it.
+        If bmp1 IsNot Nothing Then bmp1.Dispose()
         bmp1 = New Bitmap(PictureBox7.Width, PictureBox7.Height)
 
         chk_chart()
