@@ -97,7 +97,7 @@ Partial Public Class Form1
                 circle_selected(CStr(item.Tag), item.Position.Lat, item.Position.Lng)
                 GMapControl1.Refresh()
                 chrtP = dec_(vv1(1))
-                If xc.Count > chrtP - 1 Then
+                If xc.Count > chrtP Then
 
                     chk_chart()
                     Dim x As Integer = xc(chrtP) - 7
@@ -109,6 +109,7 @@ Partial Public Class Form1
                     PictureBox7.Invalidate()
                     isRealDrag = False
                 End If
+                gr.Dispose() : blackPen.Dispose()
                 ' Set after the chart is redrawn, which fills the box with the route's highest value.
                 TextBox10.Text = vv1(2)
                 Exit Sub
@@ -319,7 +320,7 @@ ending:
             End If
             retp = InStr(gapa(t), "pushbacklabels")
             If retp > 0 Then
-                st12 = CStr(Mid(grn, retp + 1))
+                st12 = CStr(Mid(gapa(t), retp + 1))
 
                 ret = InStr(st12, vbLf)
                 If ret > 0 Then
@@ -458,7 +459,7 @@ ending:
 
     End Sub
     Private Sub ClearCacheToolStripMenuItem_Click(sender As Object, e As EventArgs)
-        Dim cacheDir As String = "C\temp\cache\TileDBv5\en\"
+        Dim cacheDir As String = GMapControl1.CacheLocation & "\TileDBv5\en\"
         For Each filePath As String In Directory.GetFiles(cacheDir)
             ' A file that cannot be deleted is skipped and the loop continues; DoEvents keeps the
             ' window responsive meanwhile.
