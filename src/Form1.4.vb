@@ -188,8 +188,9 @@ ending:
         ret = InStr(idl(posi), "'waypoints")
         If ret = 0 Then Exit Function
         st1 = InStr(idl(posi), "'leaveWaypoints'")
-        ' Takes the text from 'waypoints up to 'leaveWaypoints'; its third comma-separated field
-        ' is the heading, and "0" stays when no waypoints are found.
+        If st1 = 0 Then st1 = Len(idl(posi)) + 1
+        ' Takes the text from 'waypoints up to 'leaveWaypoints' or the end; its third
+        ' comma-separated field is the heading, and "0" stays when no waypoints are found.
         st2 = Mid(idl(posi), ret, st1 - ret)
         Dim vv() As String
         vv = Split(st2, ",")

@@ -362,6 +362,8 @@ Partial Public Class Form1
 
 
             Dim k1 As Integer = InStr(idl(bp), "'leaveWaypoints'")
+            ' Without a leave section the list ends at its first "]".
+            If k1 = 0 Then k1 = InStr(k, idl(bp), "]") + 1
             wayp = Mid(idl(bp), k, k1 - k)
             railheads = Mid(idl(bp), k1)
         Else '===================End Location

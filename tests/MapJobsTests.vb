@@ -247,6 +247,11 @@ Public Class MapJobsTests
         If Ui.Modal(1500) IsNot Nothing Then Ui.Answer("OK")
         Ui.Finish(r)
         Assert.Equal(fuel.Replace(",(46.50005,8.50012,-110.0,False)", "") & "}]", Line("vehicleapproachpaths"))
+        ' Changing the first point's angle keeps the others.
+        Ui.Run(Sub() F.marker_.Text = "£vA1")
+        Ui.SetField("arwang", 45.0)
+        Ui.Call("update_vehi_angle")
+        Assert.Contains("'waypoints':[(46.50010,8.50060,45,False),(46.50010,8.50030,-90.0,False)]", Line("vehicleapproachpaths"))
         SetVehicles(fuel & "}]")
         Drag(Ov("vhoverlay").Markers(1), 30, -20)
         Dim l = Line("vehicleapproachpaths")
