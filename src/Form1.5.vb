@@ -300,10 +300,11 @@ L0:
 
         Dim ans As Integer
 
-        ' No still closes the form, and savedat runs in every case.
+        ' No still closes the form, and savedat runs, unless a save that was asked for fails: then
+        ' the form stays open with the changes.
         If sav = True Then
             ans = MsgBox("Profile changes not saved." & vbCrLf & vbCrLf & "Save changes before exit?", vbYesNo)
-            If ans = vbYes Then save_ini(curf)
+            If ans = vbYes AndAlso save_ini(curf) = False Then e.Cancel = True : Exit Sub
         End If
 
         savedat()
@@ -332,8 +333,8 @@ L0:
         If SaveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
             imap = SaveFileDialog1.FileName
-            save_ini(imap)
-            ' The unsaved flag is cleared only after the dialog is confirmed.
+            If save_ini(imap) = False Then Exit Sub
+            ' The unsaved flag is cleared only after the dialog is confirmed and the file written.
             Call set_sav(False)
 
         End If

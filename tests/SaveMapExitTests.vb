@@ -245,6 +245,13 @@ Public Class SaveMapExitTests
         Answers(closing, "No")
         Assert.Contains("hasjetway = 0", File.ReadAllText(p))
         Assert.Equal("2", File.ReadAllLines(Path.Combine(Application.StartupPath, "gsx.dat"))(18))
+        ' Yes with a write that fails keeps the window open.
+        Edit()
+        Ui.SetField("curf", Path.Combine(d, "gone", "ZZZA.ini"))
+        Dim args = New FormClosingEventArgs(CloseReason.UserClosing, False)
+        Answers(Sub() Ui.Call("Form1_FormClosing", F, args), "Yes", "OK")
+        Assert.True(args.Cancel)
+        Ui.SetField("curf", p)
         Ui.SetField("sav", False)
     End Sub
 End Class
