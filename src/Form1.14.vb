@@ -173,7 +173,7 @@ are:
     ''' Adds/deletes waypoint selected by mouse click before/after selected waypoint
     ''' </summary>
     ''' <param name="aa">true=adds waypoint before selected waypoint, false=deletes selected wp
-    ''' (wp is selected according itemtag value that contains position of wp (eg "ABC3" - 4th wp in waypoints'=[..] field ))
+    ''' (wp is selected according itemtag value that contains position of wp (eg "ABC3" - 3rd wp, counted from 1, in waypoints'=[..] field ))
     ''' </param>
 
     Sub add_nw_wp(aa As Boolean)
