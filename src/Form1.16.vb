@@ -193,7 +193,7 @@ Partial Public Class Form1
 			fnd = False
 			For i = 1 To UBound(tmps)
 				If InStr(tmps(i), aftr) > 0 Then
-					If InStr(tmps(i), vehdir) > 0 Then fnd = True
+					If InStr(tmps(i), "'" & vehdir & "'") > 0 Then fnd = True
 				End If
 			Next
 			If CInt(fnd) = 0 Then
@@ -218,21 +218,22 @@ Partial Public Class Form1
 				flt = flt & ",{'id'" & nvar & s3
 				flt = flt & ", 'leaveWaypoints': []"
 				If chk_spawn(s2) Then flt = flt & ",'spawnAtEntry': True"
-				flt = flt & "}]" & vbCrLf
+				flt = flt & "}]"
 			Else
-				flt = flt & ",{'id'" & nvar & "[],"
+				flt = flt & ",{'id'" & nvar & "[]"
 				flt = flt & ", 'leaveWaypoints': " & s3
 				If chk_spawn(s2) Then flt = flt & ",'spawnAtEntry': True"
-				flt = flt & "}]" & vbCrLf
+				flt = flt & "}]"
 			End If
 			ss = flt : GoTo L1
 		End If
 		' Rebuilds the line entry by entry and swaps the route list of the matching one.
 		ss = tmps(0) : fnd = False
 		For i = 1 To UBound(tmps)
+			fnd = False
 			If InStr(tmps(i), onlv) > 0 Then
 				If vehdir <> "" Then
-					If InStr(tmps(i), vehdir) > 0 Then
+					If InStr(tmps(i), "'" & vehdir & "'") > 0 Then
 						If InStr(tmps(i), onlv) > 0 Then fnd = True
 					End If
 				End If
@@ -254,7 +255,7 @@ Partial Public Class Form1
 						tmps(i) = upd & "waypoints':" & s3 & "," & s2
 						' What followed the old entry decides the closing: "," when more entries
 						' follow, "]" when it was last.
-						If CInt(s.EndsWith(",")) = True Then
+						If CInt(Trim(s).EndsWith(",")) = True Then
 							s = ","
 						Else
 							s = "]"
@@ -271,9 +272,9 @@ Partial Public Class Form1
 						If j = 0 Then log_("apply_vehic error") : Exit Sub
 						s2 = Mid(s2, j + 1)
 						If CInt(chk_spawn(upd)) = True Then
-							If InStr(s2, "spawn") = 0 Then s2 = ",'spawnAtEntry': True}]"
+							If InStr(s2, "spawn") = 0 Then s2 = ",'spawnAtEntry': True" & s2
 						Else
-							If InStr(s2, "spawn") > 0 Then s2 = "}]"
+							If InStr(s2, "spawn") > 0 Then s2 = Mid(s2, InStr(s2, "}"))
 						End If
 						tmps(i) = upd & "leaveWaypoints':" & s3 & s2
 					End If

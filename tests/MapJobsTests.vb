@@ -180,6 +180,43 @@ Public Class MapJobsTests
         Assert.Equal(3, Ov("vhoverlay").Markers.Count)
     End Sub
 
+    ''' <summary>Puts the vehicle line of the chosen stand in place of its own and plots it.</summary>
+    Shared Sub SetVehicles(entries As String)
+        SetGap(Gap().Replace(Line("vehicleapproachpaths"), "vehicleapproachpaths = [" & entries & "]"))
+        Ui.Call("update_map", False)
+    End Sub
+
+    ''' <summary>Draws a three-point approach (or return) path for vehicle k of ComboBox1 and applies it.</summary>
+    Shared Sub DrawVehicle(k As Integer, back As Boolean)
+        Ui.Run(Sub() F.ComboBox1.SelectedIndex = k)
+        Ask(Sub() Ui.Click(If(back, "Button30_Click", "Button26_Click_1")), "Yes")
+        ClickAt(At(-200, 120)) : ClickAt(At(-150, 160)) : ClickAt(At(-100, 200))
+        ' A return path switches the map to return paths and says so.
+        If back Then Ask(Sub() Ui.Click("Button15_Click_1")) Else Ui.Click("Button15_Click_1")
+    End Sub
+
+    <Fact>
+    Public Sub J14_PathsOfOneEntryLeaveTheOthersWhole()
+        Open("Gate 1")
+        Dim fuel = "{'id': 'Fuel Truck', 'appliesTo': ['FuelTruck'], 'conditions':{}, 'waypoints':[(46.50010,8.50060,-90.0,False),(46.50005,8.50012,-110.0,False)], 'leaveWaypoints': []}"
+        Dim bus2 = "{'id': 'Passenger Bus 2', 'appliesTo': ['PassengerBus'], 'conditions':{'side':'LEFT','context':'deboarding'}, 'waypoints':[(46.50010,8.50060,-90.0,False),(46.50005,8.50012,-110.0,False)], 'leaveWaypoints': []}"
+        ' A return path for a vehicle the line lacks is appended as one well-formed entry.
+        DrawVehicle(3, True)
+        Assert.Contains("'waypoints':[], 'leaveWaypoints': [(", Line("vehicleapproachpaths"))
+        Ui.Run(Sub() F.CheckBox24.Checked = False)
+        ' Only the boarding bus gets the new approach path; the deboarding bus after it stays as it was.
+        SetVehicles("{'id': 'Passenger Bus', 'appliesTo': ['PassengerBus'], 'conditions':{'side':'LEFT','context':'boarding'}, 'waypoints':[], 'leaveWaypoints': []}, " & bus2)
+        DrawVehicle(0, False)
+        Assert.EndsWith("}," & bus2 & "]", Line("vehicleapproachpaths"))
+        ' A return path with the spawn flag on the first of two entries keeps the list open after it.
+        SetVehicles(fuel & ", " & bus2)
+        Ui.Run(Sub() F.CheckBox22.Checked = True)
+        DrawVehicle(2, True)
+        Ui.Run(Sub() F.CheckBox22.Checked = False)
+        Ui.Run(Sub() F.CheckBox24.Checked = False)
+        Assert.EndsWith("'spawnAtEntry': True}, " & bus2 & "]", Line("vehicleapproachpaths"))
+    End Sub
+
     Shared Sub Tick(k As Boolean)
         Ui.Run(Sub()
                    F.CheckBox17.Checked = k
