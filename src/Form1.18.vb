@@ -280,10 +280,10 @@ noopenn:
         tst = ""
         For i = 1 To UBound(row)
             If i = dec_(gg(1)) + 1 Then
-                gg = Split(row(i), ",")
+                Dim tg() As String = Split(row(i), ",")
                 ' Only lat and lng are replaced, and the old third field keeps its ")" and "]".
                 ' With "[(1,2,3),(4,5,6)]" and index 1, row(2) "4,5,6)]" becomes "(lat,lng,6)]".
-                tst &= "(" & nocom(lat) & "," & nocom(lng) & "," & gg(2)
+                tst &= "(" & nocom(lat) & "," & nocom(lng) & "," & tg(2)
                 If i < UBound(row) Then tst &= ","
             Else
                 tst &= "(" & row(i)
@@ -377,7 +377,7 @@ noopenn:
 
         ss = Split(gapa(curgap), vbCrLf)
         Dim rst As String = ""
-        If InStr(s1, "push") > 0 Then rst = get_previous(s1)
+        If InStr(s1, "push") > 0 Then rst = get_previous(Replace(s1, " = ", ""))
         ' "approachpos " with a trailing space is the unnumbered key. Only numbered approach
         ' points get a recomputed angle, and only when CheckBox15 is ticked.
         If InStr(s1, "approach") > 0 And InStr(s1, "approachpos ") = 0 And CheckBox15.Checked = -1 Then
@@ -432,7 +432,7 @@ noopenn:
             g = Split(s3, " ")
             Dim s As Double = dec_(get_new_angle(0, rst, s3))
             s1 = rst & " = " & s3
-            s3 = rst & " = " & nocom(CDbl(g(0))) & " " & nocom(CDbl(g(1))) & " " & nocoms(s)
+            s3 = rst & " = " & nocom(dec_(g(0))) & " " & nocom(dec_(g(1))) & " " & nocoms(s)
             gapa(curgap) = Replace(gapa(curgap), s1, s3)
             update_map(False)
         End If

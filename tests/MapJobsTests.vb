@@ -118,6 +118,21 @@ Public Class MapJobsTests
     End Sub
 
     <Fact>
+    Public Sub J9_DraggedApproachPointTurnsThePointBeforeIt()
+        Open("Gate 1")
+        SetGap(Gap().Replace("pushbackleftpos =", "pushbackleftapproachpos2 = 46.50050 8.50010 200" & vbCrLf & "pushbackleftpos ="))
+        Ui.Call("update_map", False)
+        Dim mk = Ov("pushpp").Markers.First(Function(m) CStr(m.Tag) = "pushbackleftapproachpos2")
+        ' With the angle option ticked.
+        Ui.Run(Sub() F.CheckBox15.Checked = True)
+        Drag(mk, 40, 0)
+        Ui.Run(Sub() F.CheckBox15.Checked = False)
+        Dim prev = Line("pushbackleftapproachpos").Split(" "c)
+        Assert.Equal({"46.5004", "8.5"}, {prev(2), prev(3)})
+        Assert.NotEqual("180", prev(4))
+    End Sub
+
+    <Fact>
     Public Sub J10_DrawBoardingRouteThenDeleteOneNode()
         Open("Gate 2")
         Assert.Equal("Add Boarding Gate", Ask(Sub() Ui.Click("Button8_Click")))
