@@ -125,6 +125,7 @@ Partial Public Class Form1
         Select Case a
             Case 0
                 removeOvl(vhoverlay)
+                removeOvl(overlay)
             Case 1
                 removeOvl(overlayP)
             Case 2
@@ -305,6 +306,7 @@ Partial Public Class Form1
             matrix.RotateAt(plang, New PointF(image1.Width / 2, image1.Height / 2))
             gr.Transform = matrix
             gr.DrawImage(image1, 0, 0)
+            gr.Dispose() : matrix.Dispose() : image1.Dispose()
             Dim marker As New GMap.NET.WindowsForms.Markers.GMarkerGoogle(x, bmp)
 
             ' Offsetting by a third of the canvas puts the icon centre on the point. Example: a
@@ -420,6 +422,8 @@ kk:
 
             hof()
         Catch ex As Exception
+            hof()
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -437,7 +441,7 @@ kk:
             Next
 
             'shuffle up any blanks
-            For i = 0 To 7
+            For i = 7 To 0 Step -1
 
                 If mf(i) = "" And i < 7 Then
                     For j = i To 6
@@ -591,7 +595,7 @@ kk:
             TextBox2.Text = sp(14) 'moving map  search
 
             i = Val(sp(15))
-            If i > -1 And ListBox3.Items.Count > 0 Then ListBox3.SelectedIndex = i
+            If i > -1 And i < ListBox3.Items.Count Then ListBox3.SelectedIndex = i
 
             i = Val(sp(16))
             If i = 0 Then

@@ -14,4 +14,17 @@ Public Class StartTests
         Ui.Call("loaddat")
         Assert.Equal(1, CInt(gsx.Module2.msg(0)))
     End Sub
+
+    <Fact>
+    Public Sub J1_SavedProfileIndexBeyondTheListStillRestoresTheRest()
+        Ui.UseFolder()
+        Ui.Call("savedat")
+        Dim p = Path.Combine(Application.StartupPath, "gsx.dat")
+        Dim dat = File.ReadAllLines(p)
+        dat(15) = "5"
+        File.WriteAllText(p, String.Join(vbCrLf, dat))
+        gsx.Module2.msg(0) = 0
+        Ui.Call("loaddat")
+        Assert.Equal(1, CInt(gsx.Module2.msg(0)))
+    End Sub
 End Class
