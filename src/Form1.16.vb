@@ -471,7 +471,7 @@ L0:
 	End Sub
 	<MethodImpl(MethodImplOptions.NoInlining Or MethodImplOptions.NoOptimization)>
 	Sub chk_py()
-		Dim flt As String = Replace(curf, ".ini", ".py")
+		Dim flt As String = Replace(curf, ".ini", ".py", , , CompareMethod.Text)
 		If curf = "" Then Exit Sub
 		' Dir returns "" when no .py sits beside the .ini, so the warning is skipped.
 		If Dir(flt, FileAttribute.Normal) = "" Then Exit Sub

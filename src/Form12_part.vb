@@ -97,7 +97,7 @@ Partial Public Class Form1
             If sngle Then
                 If dec_(s(4)) > 29 Then
 
-                    width = (CDbl(s(5)) + 5) Mod 360
+                    width = (dec_(s(5)) + 5) Mod 360
                     cdt = OffsetLatLng(pt, gg, width)
 
                     tmp = tmp & "baggage_loader_front_pos = " & nocom(cdt.Lat) & " " & nocom(cdt.Lng) & " " & nocom(width) & vbCrLf

@@ -287,11 +287,6 @@ Public Class MapJobsTests
     End Sub
 
     ''' <summary>Puts the vehicle line of the chosen stand in place of its own and plots it.</summary>
-    Shared Sub SetVehicles(entries As String)
-        SetGap(Gap().Replace(Line("vehicleapproachpaths"), "vehicleapproachpaths = [" & entries & "]"))
-        Ui.Call("update_map", False)
-    End Sub
-
     ''' <summary>Draws a three-point approach (or return) path for vehicle k of ComboBox1 and applies it.</summary>
     Shared Sub DrawVehicle(k As Integer, back As Boolean)
         Ui.Run(Sub() F.ComboBox1.SelectedIndex = k)
@@ -311,11 +306,11 @@ Public Class MapJobsTests
         Assert.Contains("'waypoints':[], 'leaveWaypoints': [(", Line("vehicleapproachpaths"))
         Ui.Run(Sub() F.CheckBox24.Checked = False)
         ' Only the boarding bus gets the new approach path; the deboarding bus after it stays as it was.
-        SetVehicles("{'id': 'Passenger Bus', 'appliesTo': ['PassengerBus'], 'conditions':{'side':'LEFT','context':'boarding'}, 'waypoints':[], 'leaveWaypoints': []}, " & bus2)
+        SetVehicles("vehicleapproachpaths = [{'id': 'Passenger Bus', 'appliesTo': ['PassengerBus'], 'conditions':{'side':'LEFT','context':'boarding'}, 'waypoints':[], 'leaveWaypoints': []}, " & bus2 & "]")
         DrawVehicle(0, False)
         Assert.EndsWith("}," & bus2 & "]", Line("vehicleapproachpaths"))
         ' A return path with the spawn flag on the first of two entries keeps the list open after it.
-        SetVehicles(fuel & ", " & bus2)
+        SetVehicles("vehicleapproachpaths = [" & fuel & ", " & bus2 & "]")
         Ui.Run(Sub() F.CheckBox22.Checked = True)
         DrawVehicle(2, True)
         Ui.Run(Sub() F.CheckBox22.Checked = False)
