@@ -236,8 +236,9 @@ Public Class MapJobsTests
         Assert.True(fits)
     End Sub
 
+    ''' <summary>Puts line l in place of the chosen stand's vehicle line and plots it.</summary>
     Shared Sub SetVehicles(l As String)
-        Ui.SetGap(Ui.Gap().Replace(Line("vehicleapproachpaths"), l))
+        SetGap(Gap().Replace(Line("vehicleapproachpaths"), l))
         Ui.Run(Sub()
                    F.CheckBox21.Checked = True
                    F.CheckBox25.Checked = False
@@ -250,7 +251,7 @@ Public Class MapJobsTests
         Open("Gate 1")
         ' Last in the stand, with no line break after it, the line is still read.
         Dim v = Line("vehicleapproachpaths")
-        Ui.SetGap(Ui.Gap().Replace(v & vbCrLf, "").TrimEnd() & vbCrLf & v)
+        SetGap(Gap().Replace(v & vbCrLf, "").TrimEnd() & vbCrLf & v)
         SetVehicles(v)
         Assert.Equal(3, Ov("vhoverlay").Markers.Count)
         Dim fuel = "vehicleapproachpaths = [{'id': 'Fuel Truck', 'appliesTo': ['FuelTruck'], 'conditions':{}, 'waypoints':[(46.50010,8.50060,-90.0,False),(46.50010,8.50030,-90.0,False),(46.50005,8.50012,-110.0,False)]"
@@ -286,7 +287,6 @@ Public Class MapJobsTests
         Assert.Equal(l, Line("vehicleapproachpaths"))
     End Sub
 
-    ''' <summary>Puts the vehicle line of the chosen stand in place of its own and plots it.</summary>
     ''' <summary>Draws a three-point approach (or return) path for vehicle k of ComboBox1 and applies it.</summary>
     Shared Sub DrawVehicle(k As Integer, back As Boolean)
         Ui.Run(Sub() F.ComboBox1.SelectedIndex = k)
