@@ -6,10 +6,9 @@ Partial Public Class Form1
 
     Public Sub plot_chart(aa As Byte)
         Dim e, s As Long
-        Dim g1, g2 As Color
+        Dim g1 As Color
         Dim q As Integer
         Dim line As String
-        Dim bbh As String
         Dim xx As String()
         Dim height_() As String
         Dim xh As Integer
@@ -343,12 +342,10 @@ Partial Public Class Form1
         ' marker_.Text encodes the target. The third character is a letter giving the idl entry (A
         ' = 0), and the number from the fourth character is the waypoint index; "xxC4" gives bp 2
         ' and gpn 4.
-        Dim cnt As Integer = Val(Mid(marker_.Text, 4))
         bp = Asc(Mid(marker_.Text, 3, 1)) - 65
         gpn = Val(Mid(marker_.Text, 4))
         Dim railhead As String
         Dim wayp As String
-        Dim wayp2 As String
 
         ' Unticked edits the 'waypoints' list and ticked edits 'leaveWaypoints'. The text after
         ' the edited list is carried over unchanged in railheads.
@@ -402,7 +399,6 @@ Partial Public Class Form1
 
     Private Sub Button4_Click_1(sender As Object, e As EventArgs) Handles Button4.Click
 
-        Dim md() As String
         Dim seltx As String = marker_.Text
         Dim qq() As String
         If InStr(seltx, "push") > 0 Then CheckBox15.Checked = False

@@ -244,7 +244,7 @@ v:      MsgBox(ErrorToString())
     End Function
 
     Public Function save_ini(ByVal f As Object) As Boolean
-        Dim a$ = "", k As Integer, s2 As String = ""
+        Dim k As Integer, s2 As String = ""
         On Error GoTo v
         If nosav = -1 Then MsgBox("Profile cannot be saved") : Exit Function
         ' Pending route or rotation edits are applied before the sections are joined, so they are
@@ -370,7 +370,6 @@ v:      MsgBox(ErrorToString())
         Me.KeyPreview = True
         bmp1 = New Bitmap(PictureBox7.Width, PictureBox7.Height)
 
-        Dim routelocations As List(Of Double) = New List(Of Double)
         get_lvcolumns(1)
 
         GMapControl1.MapProvider = BingSatelliteMapProvider.Instance

@@ -238,8 +238,8 @@ ending:
 ending:
     End Sub
     Sub _add(ByVal a As Integer, ByVal t As Integer)
-        Dim b, vv_() As String, ret As Integer
-        Dim stt1 As String, ch As String, grn As String = ""
+        Dim vv_() As String, ret As Integer
+        Dim stt1 As String, ch As String
         Dim st11, st12 As String
         On Error GoTo ending
         ' curgap is set to t for the calls below and put back near the end; the Exit Sub paths

@@ -95,7 +95,7 @@ err_:
 
     Public Sub get_folder(ByVal ss As String, ByVal aa As Boolean) 'profile list
         Dim d As String, f As String, s As String
-        Dim dt As String = pthgsx, t As String = "", ii As Integer
+        Dim t As String = "", ii As Integer
 
 
         Dim marker As String = ""

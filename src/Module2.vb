@@ -103,7 +103,6 @@ Module Module2
     ''' ".dat" shows a message.
     ''' </summary>
     Public Function loadtext(ByVal f As String) As String
-        Dim r As String = ""
         loadtext = ""
         If f = "" Then Exit Function
 
