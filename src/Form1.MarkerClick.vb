@@ -304,7 +304,7 @@ ending:
             Dim retp As Integer
             retp = InStr(gapa(t), "maxwingspan")
             If retp > 0 Then
-                st11 = CStr(Mid(gapa(t), retp + 1))
+                st11 = Mid(gapa(t), retp + 1)
                 ret = InStr(st11, vbLf)
                 If ret > 0 Then
                     st11 = st11.Substring(0, ret - 1)
@@ -321,7 +321,7 @@ ending:
             End If
             retp = InStr(gapa(t), "pushbacklabels")
             If retp > 0 Then
-                st12 = CStr(Mid(gapa(t), retp + 1))
+                st12 = Mid(gapa(t), retp + 1)
 
                 ret = InStr(st12, vbLf)
                 If ret > 0 Then
