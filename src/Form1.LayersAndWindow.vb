@@ -230,7 +230,7 @@ L0:
             lbl = LCase(tmp.items(i)) & " "
             ' Treats line breaks inside an item as spaces so that multi-line entries can still
             ' match.
-            lbl = Replace(lbl, Chr(13), " ")
+            lbl = Replace(lbl, vbCr, " ")
             If InStr(lbl, srch) > 0 Then tmp.selectedindex = i : by = True : Exit For
         Next
 

@@ -23,7 +23,7 @@ Partial Public Class Form1
                 ' Only pos or points keys with values longer than 12 characters are read as
                 ' coordinates.
                 If (ff(0).Contains("pos") Or ff(0).Contains("points")) And Len(ff(1)) > 12 Then
-                    ff(1) = Replace(ff(1), Chr(13), "")
+                    ff(1) = Replace(ff(1), vbCr, "")
                     If InStr(ff(1), "(") = 0 Then
                         ff(1) = Trim(ff(1))
                         If InStr(ff(1), ",") = 0 Then
@@ -237,7 +237,7 @@ v:      MsgBox(ErrorToString())
             If p2 > 0 Then
                 tp = tp.Substring(0, p2 - 1)
                 p2 = InStr(tp, "=")
-                tp = Replace(tp, Chr(13), "")
+                tp = Replace(tp, vbCr, "")
                 If p2 > 0 Then get_maxwing = dec_(Mid(tp, p2 + 1))
             End If
         End If
@@ -248,16 +248,16 @@ v:      MsgBox(ErrorToString())
         On Error GoTo v
         If nosav = -1 Then MsgBox("Profile cannot be saved") : Exit Function
         ' Pending route or rotation edits are applied before the sections are joined, so they are
-        ' included in the save. 6 is the Yes result.
+        ' included in the save.
         If draw_route = -1 Then
 
             k = MsgBox("Save route?", MsgBoxStyle.YesNo)
-            If k = 6 Then apply_()
+            If k = vbYes Then apply_()
             draw_route = False
         Else
             If Label23.BackColor = Color.Orange Then
                 k = MsgBox("Save rotation?", MsgBoxStyle.YesNo)
-                If k = 6 Then apply_()
+                If k = vbYes Then apply_()
                 arrow = 0
             End If
         End If

@@ -58,8 +58,7 @@ err_:
         ' True converts to -1 in VB, so this tests whether Panel10 is showing.
         If Panel10.Visible = -1 Then
             m = MsgBox("Exit Edit?", MsgBoxStyle.YesNo)
-            ' 6 is the value MsgBox returns for Yes.
-            If m <> 6 Then Exit Sub
+            If m <> vbYes Then Exit Sub
             exit_edit(True)
         End If
 
