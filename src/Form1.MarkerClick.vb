@@ -382,7 +382,7 @@ ending:
         If stt1 = "" Then Exit Sub
         Dim vv_() As String
         vv_ = Split(stt1)
-        Dim curx As Double = dec_(vv_(0)), cury As Double = dec_(vv_(1))
+        Dim lat As Double = dec_(vv_(0)), lng As Double = dec_(vv_(1))
         ' get plang
         If UBound(vv_) > 1 Then
             plang = 0
@@ -400,11 +400,11 @@ ending:
         Select Case a
             Case 3
 
-                stair = stair & "£" & nocom(curx) & "," & nocom(cury) & "," & nocom(plang) & "," & s1 & "," & stt1
+                stair = stair & "£" & nocom(lat) & "," & nocom(lng) & "," & nocom(plang) & "," & s1 & "," & stt1
 
             Case 4
 
-                bagg = bagg & "£" & nocom(curx) & "," & nocom(cury) & "," & nocom(plang) & "," & s1 & "," & stt1
+                bagg = bagg & "£" & nocom(lat) & "," & nocom(lng) & "," & nocom(plang) & "," & s1 & "," & stt1
         End Select
 
         Exit Sub
