@@ -483,7 +483,6 @@ L0:
 
         Dim points As New List(Of PointLatLng)
         Dim lat As Double = center.Lat * Math.PI / 180
-        Dim lng As Double = center.Lng * Math.PI / 180
         ' Running to segments inclusive gives segments + 1 points, and the last one lands on the
         ' first again at 2π.
         For i As Integer = 0 To segments

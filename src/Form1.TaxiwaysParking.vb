@@ -176,7 +176,6 @@ Partial Public Class Form1
         ' Every piece after the first starts with one segment's fields; the loop below skips piece
         ' 0 and any piece without a vbCr.
         Dim ar() As String = Split(aptx, vbLf & gr(1) & "|")
-        Dim pts As New List(Of PointLatLng)
         ' loop taxiwas
         Dim ar2() As String
 

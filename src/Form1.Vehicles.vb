@@ -22,7 +22,6 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub delete_vehic(aa As Integer)
         Dim up As Integer
-        Dim rr As Integer
         Dim r As Byte
         Dim a As String = ""
         Dim c() As String
@@ -353,7 +352,6 @@ ea:
     Sub chk_bracks(s1 As String)
         Dim r1() As String
         Dim r2() As String
-        Dim k As Integer
 
         r1 = Split(s1, "{")
         r2 = Split(s1, "}")
