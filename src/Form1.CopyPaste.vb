@@ -174,8 +174,7 @@ Partial Public Class Form1
             MsgBox("Profile not saved")
             Exit Sub
         End If
-        Dim var As String = curf
-        If save_ini(var) = False Then Exit Sub
+        If save_ini(curf) = False Then Exit Sub
         set_sav(False)
     End Sub
 
@@ -504,8 +503,7 @@ xxx:
             .TextBox1.Text = srchtxt
             Form4.ShowDialog()
             If txted = True Then
-                Dim xx As Boolean = chk_code(3)
-                If xx = True Then MsgBox("Code has not been applied") : Exit Sub
+                If chk_code(3) = True Then MsgBox("Code has not been applied") : Exit Sub
                 ' Gate text is replaced only if the editor changed it and chk_code(3) reports no
                 ' problem.
                 gapa(curgap) = Mid(.Texttmp.Text, 2)
@@ -612,7 +610,6 @@ xxx:
     Private Sub ListBox13_MouseDown(sender As Object, e As MouseEventArgs) Handles ListBox13.MouseDown
         Dim ii As Int32 = ListBox13.SelectedIndex
         Dim key As String = ""
-        Dim tmp As String = ""
 
         If ii < 0 Then Exit Sub
         On Error Resume Next
@@ -632,8 +629,7 @@ xxx:
             ' replace.
             add_gap(key & dat)
         End If
-        tmp = key & dat
-        replace_line(key, tmp, True)
+        replace_line(key, key & dat, True)
         MsgBox("Inserted: " & dat)
         update_map(False)
     End Sub

@@ -309,8 +309,7 @@ Partial Public Class Form1
         t = get_vehic_line()
         ' Empty entries in the vehicle line are removed by turning ",," into ",".
         If InStr(t, ",,") > 0 Then
-            Dim k As String = Replace(t, ",,", ",")
-            gapa(curgap) = Replace(gapa(curgap), t, k)
+            gapa(curgap) = Replace(gapa(curgap), t, Replace(t, ",,", ","))
         End If
         ' The map is redrawn only after a gatepos height was added, because only that message
         ' contains "fixed".

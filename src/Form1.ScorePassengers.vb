@@ -55,8 +55,7 @@ Partial Public Class Form1
         End If
         If InStr(gap, "vehicleapproach") > 0 Then
             Dim vehicles As String()
-            Dim vehLine As String = get_vehic_line()
-            vehicles = Split(vehLine, "{'id")
+            vehicles = Split(get_vehic_line(), "{'id")
             ' Splitting on "{'id" yields one part more than there are vehicle entries. For
             ' example, three entries give UBound 3 and add 6 points.
             score = score + UBound(vehicles) * 2
