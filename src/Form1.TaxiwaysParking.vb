@@ -111,7 +111,7 @@ Partial Public Class Form1
         ' Removing the old overlay first stops repeated plots from stacking, and also clears the
         ' map when the box is unchecked.
         If GMapControl1.Overlays.Contains(txoverlay) Then GMapControl1.Overlays.Remove(txoverlay) : txoverlay.Clear()
-        If CheckBox17.Checked = 0 Then
+        If CheckBox17.Checked = False Then
             Me.GMapControl1.Invalidate()
             hof()
             Exit Sub
@@ -256,7 +256,7 @@ errhan:
     End Sub
 
     Private Sub CheckBox13_MouseUp(sender As Object, e As MouseEventArgs) Handles CheckBox13.MouseUp
-        update_map(0)
+        update_map(False)
     End Sub
 
     Private Sub PictureBox12_MouseMove(sender As Object, e As MouseEventArgs) Handles PictureBox12.MouseMove
@@ -266,14 +266,14 @@ errhan:
     Private Sub Panel8_MouseMove(sender As Object, e As MouseEventArgs) Handles Panel8.MouseMove
         ' Moving onto the panel means the pointer has left both icons, so both highlights are
         ' cleared.
-        HighlightTrash(PictureBox12, 0) ' Reset all trash cans
-        HighlightTrash(PictureBox4, 0) ' Reset all trash cans
+        HighlightTrash(PictureBox12, False) ' Reset all trash cans
+        HighlightTrash(PictureBox4, False) ' Reset all trash cans
 
         isTrashHover = False
     End Sub
 
     Private Sub CheckBox18_MouseUp(sender As Object, e As MouseEventArgs) Handles CheckBox18.MouseUp
-        update_map(0)
+        update_map(False)
     End Sub
 
     Private Sub Button12_Click(sender As Object, e As EventArgs) Handles Button12.Click
@@ -376,8 +376,8 @@ s:
             End If
 
         End If
-        ' True equals -1 in VB comparisons, so this exits when the bus check above failed.
-        If cte = -1 Then Exit Sub
+        ' Exits when the bus check above failed.
+        If cte = True Then Exit Sub
 
         i = ComboBox1.SelectedIndex
         If i > -1 Then
@@ -432,15 +432,15 @@ s:
 
     Private Sub CheckBox21_MouseUp(sender As Object, e As MouseEventArgs) Handles CheckBox21.MouseUp
         ' The tick is undone when no slot is selected.
-        If curgap = -1 Then CheckBox21.Checked = 0 : MsgBox("Select parking slot") : Exit Sub
+        If curgap = -1 Then CheckBox21.Checked = False : MsgBox("Select parking slot") : Exit Sub
 
-        update_map(0)
+        update_map(False)
     End Sub
 
     Private Sub CheckBox25_MouseUp(sender As Object, e As MouseEventArgs) Handles CheckBox25.MouseUp
-        If curgap = -1 Then CheckBox25.Checked = 0 : MsgBox("Select parking slot") : Exit Sub
+        If curgap = -1 Then CheckBox25.Checked = False : MsgBox("Select parking slot") : Exit Sub
 
-        update_map(0)
+        update_map(False)
     End Sub
 
     Private Sub CheckBox21_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox21.CheckedChanged
@@ -453,7 +453,7 @@ s:
         Dim chka As String = ""
 
         If GMapControl1.Overlays.Contains(overlayPa) Then GMapControl1.Overlays.Remove(overlayPa) : overlayPa.Clear()
-        If CheckBox20.Checked = 0 Then
+        If CheckBox20.Checked = False Then
             Me.GMapControl1.Invalidate()
             hof()
             Exit Sub

@@ -69,7 +69,7 @@ Partial Public Class Form1
                 ' MsgBox returns 6 for Yes and 7 for No. r then codes the outcome: 0 not
                 ' found, 6 removed, 7 cancelled, 8 malformed line, 9 already empty.
                 r = MsgBox("Remove " & ComboBox1.Text & " '" & ss & "' path?", MsgBoxStyle.YesNo)
-                If r = 6 Then
+                If r = vbYes Then
                     q = InStr(LCase(d(up)), "'leavewaypoints")
                     If q > 0 Then
                         p1 = d(up).Substring(0, q - 1)
