@@ -55,8 +55,7 @@ Partial Public Class Form1
         End If
         If InStr(gap, "vehicleapproach") > 0 Then
             Dim vehicles As String()
-            Dim vehLine As String = get_vehic_line()
-            vehicles = Split(vehLine, "{'id")
+            vehicles = Split(get_vehic_line(), "{'id")
             ' Splitting on "{'id" yields one part more than there are vehicle entries. For
             ' example, three entries give UBound 3 and add 6 points.
             score = score + UBound(vehicles) * 2
@@ -483,7 +482,6 @@ L0:
 
         Dim points As New List(Of PointLatLng)
         Dim lat As Double = center.Lat * Math.PI / 180
-        Dim lng As Double = center.Lng * Math.PI / 180
         ' Running to segments inclusive gives segments + 1 points, and the last one lands on the
         ' first again at 2π.
         For i As Integer = 0 To segments

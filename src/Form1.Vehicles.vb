@@ -22,7 +22,6 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub delete_vehic(aa As Integer)
         Dim up As Integer
-        Dim rr As Integer
         Dim r As Byte
         Dim a As String = ""
         Dim c() As String
@@ -70,7 +69,7 @@ Partial Public Class Form1
                 ' MsgBox returns 6 for Yes and 7 for No. r then codes the outcome: 0 not
                 ' found, 6 removed, 7 cancelled, 8 malformed line, 9 already empty.
                 r = MsgBox("Remove " & ComboBox1.Text & " '" & ss & "' path?", MsgBoxStyle.YesNo)
-                If r = 6 Then
+                If r = vbYes Then
                     q = InStr(LCase(d(up)), "'leavewaypoints")
                     If q > 0 Then
                         p1 = d(up).Substring(0, q - 1)
@@ -353,7 +352,6 @@ ea:
     Sub chk_bracks(s1 As String)
         Dim r1() As String
         Dim r2() As String
-        Dim k As Integer
 
         r1 = Split(s1, "{")
         r2 = Split(s1, "}")
