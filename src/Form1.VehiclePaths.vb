@@ -1,6 +1,5 @@
 Imports System.Drawing.Drawing2D
 Imports System.Net.Sockets
-Imports xp = gsx.XPlaneConnector1
 Imports GMap.NET
 Imports GMap.NET.WindowsForms
 Imports GMap.NET.MapProviders
@@ -27,7 +26,7 @@ Partial Public Class Form1
         Dim bv As Double
         Dim i As Integer
         Dim k As Integer
-        Dim s1, s2 As String
+        Dim s1 As String
         s1 = ""
         ' The first pass keeps only latitude, longitude and heading from each "(...)" group,
         ' dropping any fourth field.
@@ -87,22 +86,17 @@ Partial Public Class Form1
     Public Sub plonk_vhc_item(s As String, lat As Double, lng As Double)
 
         Dim he As String = ""
-        Dim loo As Integer
 
         Dim s4 As String = ""
         Dim s5 As String = ""
         Dim s6 As String = ""
-        Dim s7 As String = ""
         Dim loc As Integer
         Dim ex As Integer
         Dim vmod As String = ""
         Dim s10() As String
         Dim s8() As String
-        Dim s9() As String
-        Dim rev As Boolean
         Dim co As Integer
         Dim s11 As String = ""
-        Dim s12 As String = ""
 
         If tabs <> 2 Then Exit Sub
 
@@ -177,7 +171,6 @@ Partial Public Class Form1
 
 
         s6 = get_vehic_line()
-        s9 = Split(s6, "'")
         s6 = Replace(s6, "{ ", "{")
         s10 = Split(s6, "{'id'")
 
@@ -187,8 +180,6 @@ Partial Public Class Form1
         ' comma.
         For i = 1 To UBound(s10)
 
-
-            rev = False
 
             If InStr(s10(i), vmod) > 0 Then
 
