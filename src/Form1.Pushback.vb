@@ -59,8 +59,6 @@ Partial Public Class Form1
                 If Trim(rttmp) = "" Then Continue For
                 rttmp = Replace(rttmp, " :", ":", 1, -1, CompareMethod.Binary)
                 pstr = get_pushpos(rttmp, 0)
-                Dim pstr2 As String = get_pushpos(rttmp, 1)
-                Dim pstr3 As String = get_pushpos(rttmp, 2)
                 ' As with the braces, element 0 is whatever comes before the first "(". Each later
                 ' element is one "lat,lon,heading" point.
                 spl2 = Split(pstr, "(", -1, CompareMethod.Binary)
