@@ -198,7 +198,7 @@ are:
         If aa = True Then
             ' Copies the first iw waypoints, then the new one, then the rest. With iw = 3 the new
             ' waypoint becomes the fourth.
-            For i = 1 To CInt(iw)
+            For i = 1 To iw
                 wl += "(" + sa(i)
             Next
             Dim mstr() As String = Split(Label4.Text, " ")
