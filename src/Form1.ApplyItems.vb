@@ -253,8 +253,6 @@ yy1:
         Dim ab As Integer
         Dim tstr As String = ""
         Dim llp As String = ""
-        Dim lsgp As String = ""
-        Dim byy As String = ""
 
         On Error GoTo yy1
 
@@ -335,7 +333,6 @@ yy1:
     Sub replace_line(ByVal type As String, ByVal s4 As String, ByVal k As Boolean)
         On Error GoTo ex
         Dim r As Integer
-        Dim tmp As String = ""
         ''type=e.g. gatepos
         ''s4=e.g. gapa(curgap) (will have everything: marker = blah  x y 0.0  0
 
@@ -425,8 +422,7 @@ ex:
 
     Public Sub apply_()
 
-        Dim tstr As String = ""
-        Dim str02 As String = ""
+        Dim mkey As String = ""
         Dim ar() As String
         Dim llp2 As String = ""
         Dim str2 As String = ""
@@ -434,7 +430,7 @@ ex:
         On Error GoTo yy1
 
         llp2 = Trim(marker_.Text) & " "
-        str02 = Trim(marker_.Text)
+        mkey = Trim(marker_.Text)
 
         ' Items with only coordinates go through apply_obj; pushback routes have their own
         ' handler.
@@ -469,8 +465,8 @@ ex:
         If llp2 = "[]" Then Call remove_line("", -1) : Exit Sub
         llp2 = Trim(llp2)
         llp2 = Replace(llp2, " ", ",")
-        If InStr(str02, "vehic") > 0 Then
-            apply_vehicle(str02, llp2) '' goes to juncs vehicle path
+        If InStr(mkey, "vehic") > 0 Then
+            apply_vehicle(mkey, llp2) '' goes to juncs vehicle path
 
             GMapControl1.Cursor = Cursors.Arrow
             Call set_orange(False)
@@ -497,19 +493,19 @@ ex:
         llp2 = Trim(marker_.Text) & " = " & llp2
         ' Ensures the search key ends with "=" so it matches the key line and not a mention
         ' elsewhere.
-        If InStr(str02, "=") = 0 Then str02 = str02 & " ="
+        If InStr(mkey, "=") = 0 Then mkey = mkey & " ="
 
         Button15.Visible = False
         PictureBox2.Visible = False
-        If InStr(gapa(curgap), str02) = 0 Then
+        If InStr(gapa(curgap), mkey) = 0 Then
             Call add_gap(llp2)
         Else
-            Call replace_line(str02, llp2, True)
+            Call replace_line(mkey, llp2, True)
             ar = Split(gapa(curgap), vbCrLf)
             str2 = ""
             For ia = 0 To UBound(ar)
                 If ar(ia) <> "" Then
-                    If InStr(ar(ia), str02) > 0 Then ar(ia) = llp2
+                    If InStr(ar(ia), mkey) > 0 Then ar(ia) = llp2
                     str2 = str2 & ar(ia) & vbCrLf
                 End If
             Next
