@@ -322,8 +322,6 @@ L0:
 		Dim sa3() As String
 		Dim lat1 As Double : Dim lon1 As Double
 		Dim lat2 As Double : Dim lon2 As Double
-		Dim lat3 As Double : Dim lon3 As Double
-		Dim r As Double
 		Dim s As String = ""
 		Dim gate_bear As String = ""
 		Dim i As Integer
@@ -433,7 +431,6 @@ L0:
 	End Function
 	Sub get_list3(aa As Boolean)
 		On Error Resume Next
-		Dim s2 = ""
 		Dim ta As Boolean
 		If CInt(aa) Then
 			strtpos = 1
