@@ -6,7 +6,7 @@ Partial Public Class Form1
 
     Sub search()
 
-        Dim i As Integer, s As Integer, x As String = "", cnt As Integer, xx As Integer, t() As String, y As String = "", z As String = "", r As Integer, w As String = LCase(TextBox2.Text)
+        Dim i As Integer, s As Integer, cnt As Integer, xx As Integer, t() As String, y As String = "", z As String = "", r As Integer, w As String = LCase(TextBox2.Text)
         ' Any runtime error skips only the failing statement and the loop carries on, so a
         ' malformed section never aborts the search.
         On Error GoTo 1
@@ -24,7 +24,6 @@ Partial Public Class Form1
             ' every section goes through so that those lacking the term can be listed.
             If s = 0 And CheckBox16.Checked = 0 Then Continue For
             y = ""
-            x = ""
             ' The section's first line is its header. Without a line feed, y stays empty and the
             ' rows get a blank gate name.
             xx = InStr(gapa(i), vbLf)
@@ -103,7 +102,7 @@ Partial Public Class Form1
 
     Sub plot_object(ByVal a As Integer)
         Dim st() As String, m() As String, i As Integer
-        Dim zz As String = "", color As Integer = 0, dd As String = ""
+        Dim zz As String = "", color As Integer = 0
         '   0 NewObjects 
         '   1 pushback
         '   2 marshaller  
@@ -112,7 +111,7 @@ Partial Public Class Form1
         '   4 bagger has a second entry for plane or train
         '   5 planes
         '   6 push path
-        Dim ang As Integer, s() As String, u As Integer, splt2 As String = ""
+        Dim ang As Integer, u As Integer, splt2 As String = ""
 
         On Error GoTo kk
         ' No current position means nothing to centre on, so nothing is plotted.
