@@ -142,7 +142,6 @@ noopenn:
 
         ' check for duplicates 
         Dim d As List(Of String) = FindDuplicateKeys(keys)
-        Dim dd As List(Of String) = FindDuplicateKeys(keys)
         ' Once the user ticks "don't show again", msg(2) becomes 1 and this dialog is not shown
         ' again.
         If d.Any And msg(2) = 0 Then
@@ -236,13 +235,11 @@ noopenn:
     End Function
 
     Private Sub OnMarkerDragEnd(m As GMapMarker)
-        Dim drag As Boolean
         Dim lat As Double = m.Position.Lat
         Dim lng As Double = m.Position.Lng
         ' Uses the larger marker dimension as the size passed to drag_end.
         Dim ss As Integer = m.Size.Width
         If ss < m.Size.Height Then ss = m.Size.Height
-        Dim ty() As String = Split(Label4.Text, " ")
         Dim s1 As String = m.Tag
         s1 = Replace(s1, " =", "")
         s1 = Trim(s1)
@@ -252,7 +249,7 @@ noopenn:
             replace_marker(s1, lat, lng)
         Else
 
-            drag = drag_end(s1, m.Position.Lat, m.Position.Lng, ss)
+            drag_end(s1, m.Position.Lat, m.Position.Lng, ss)
             marker_.Visible = True
         End If
     End Sub
@@ -310,7 +307,6 @@ noopenn:
     Public Function get_previous(ByVal s1 As String) As String
 
         Dim l As Integer = Val(right_(s1, 1))
-        Dim os1 As String = s1
         ' A final character that is not a digit, or is 0, means there is no previous point.
         If l = 0 Then Return ""
         l -= 1
