@@ -14,10 +14,8 @@ Partial Public Class Form1
         Dim tmp As String = ""
         Dim st As String = ""
         Dim width As Integer
-        Dim pis As String = ""
         Dim ln() As String
         Dim sngle As Boolean = False
-        Dim tcr As String
 
         ' Any runtime error, such as a record with too few fields, resumes at the next statement.
         ' A malformed record therefore yields partial text instead of an exception.
@@ -51,8 +49,6 @@ Partial Public Class Form1
             ln = Split(inip1, vbCrLf)
             Dim oo As String = ""
             For ii = 0 To UBound(ln)
-                Dim po As Integer = 0
-                po = InStr(ln(ii), "type = ")
                 ' Only the maxwingspan and hasjetway template lines are rewritten. Every other
                 ' template line is copied as is.
                 If ln(ii).Contains("maxwingspan = ") Then
@@ -157,7 +153,6 @@ r1:
         ' Entries are numbered from 1 and index 0 is never scored, so at least one entry beyond
         ' index 0 must exist.
         If UBound(gapa) < 1 Then MsgBox("No data") : Exit Sub
-        Dim total_mark As Double
 
         Dim indcs() As Integer
         Dim scre() As Long
@@ -169,7 +164,6 @@ r1:
         ReDim np(UBound(gapa))
         ListBox15.Items.Clear()
         Dim j, mx, mn As Integer
-        Dim s1 As String
         Dim s As Long
 
         Dim done As Boolean
@@ -178,8 +172,8 @@ r1:
         mn = 100
         hon()
 
-        Dim maxgap As Integer
-        maxgap = curgap
+        Dim savedgap As Integer
+        savedgap = curgap
         For i = 1 To UBound(gapa)
             scre(i) = get_score(i, 0)
             indcs(i) = i
@@ -195,14 +189,13 @@ r1:
             np(i) = get_line(1)
             scr(i) = scre(i)
         Next
-        curgap = maxgap
+        curgap = savedgap
 
         ' The star count comes from the best score. mx = 24 gives 24 / 7 = 3.43, stored as 3 and
         ' clamped to 1..5, so "3s.png" is loaded.
         lwidth = mx / 7
         If lwidth < 1 Then lwidth = 1
         If lwidth > 5 Then lwidth = 5
-        s1 = New String("*", lwidth)
 
         pngf = Application.StartupPath & "\system\imgs\" & lwidth & "s.png"
         Dim b As Bitmap
@@ -219,7 +212,6 @@ r1:
         lwidth = Math.Round(UBound(od) / UBound(gapa) * 100 / 20)
         If lwidth < 1 Then lwidth = 1
         If lwidth > 5 Then lwidth = 5
-        s1 = New String("*", lwidth)
 
         pngf = Application.StartupPath & "\system\imgs\" & lwidth & "s.png"
         b = PictureBox5.Image
@@ -660,7 +652,7 @@ r1:
     ''' </summary>
     Sub remove_line(ByVal s3 As String, ByVal aa As String)
         Dim i As Integer
-        Dim s1, pls() As String
+        Dim pls() As String
         Dim p As Integer = -1
         Dim s2 As String = ""
 
