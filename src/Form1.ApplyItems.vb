@@ -256,7 +256,7 @@ yy1:
 
         On Error GoTo yy1
 
-        If s3.Contains("passengerentergatepost") = -1 Then
+        If s3.Contains("passengerentergatepost") = True Then
             If InStr(gapa(curgap), "nopassengerbus =") = 0 Then
                 Call chk_crlf(0)
                 gapa(curgap) = gapa(curgap) & "nopassengerbus = 1" & vbCrLf

@@ -29,7 +29,7 @@ Partial Public Class Form1
 		s3 = "["
 		' Unchecked writes the route forward into 'waypoints'; checked writes it last-to-first
 		' into 'leaveWaypoints'.
-		If CInt(CheckBox23.Checked) = 0 Then
+		If CheckBox23.Checked = False Then
 			vha(ComboBox1.SelectedIndex) = 1
 			' Each point's heading is the bearing from the previous point to it. The first point
 			' takes the bearing from point 0 to point 1, so at least two points are needed.
@@ -165,9 +165,9 @@ Partial Public Class Form1
 		If i = 0 Then
 			nvar = "vehicleapproachpaths = [{'id'" & nvar
 			flt = ""
-			If CInt(chk_spawn(s2)) = True Then flt = ", 'spawnAtEntry': True"
+			If chk_spawn(s2) = True Then flt = ", 'spawnAtEntry': True"
 			If InStr(s2, "Bag") > 0 Or InStr(s2, "Lo") > 0 Then flt = ""
-			If CInt(CheckBox23.Checked) = 0 Then
+			If CheckBox23.Checked = False Then
 				nvar = nvar & s3
 				nvar = nvar & ", 'leaveWaypoints': []" & flt & "}]"
 			Else
@@ -196,7 +196,7 @@ Partial Public Class Form1
 					If InStr(tmps(i), "'" & vehdir & "'") > 0 Then fnd = True
 				End If
 			Next
-			If CInt(fnd) = 0 Then
+			If fnd = False Then
 				' If the display name is already used, the new entry is numbered by its
 				' occurrences, e.g. one existing "Passenger Bus" gives "Passenger Bus 2".
 				sa3 = Split(flt, onlv)
@@ -211,10 +211,10 @@ Partial Public Class Form1
 				If InStr(tmps(i), aftr) > 0 Then fnd = True
 			Next
 		End If 'vehdir=""
-		If CInt(fnd) = 0 Then
+		If fnd = False Then
 			' Drops the closing "]" so the new entry can be appended and the list closed again.
 			flt = flt.Substring(0, flt.Length - 1)
-			If CInt(CheckBox23.Checked) = 0 Then
+			If CheckBox23.Checked = False Then
 				flt = flt & ",{'id'" & nvar & s3
 				flt = flt & ", 'leaveWaypoints': []"
 				If chk_spawn(s2) Then flt = flt & ",'spawnAtEntry': True"
@@ -240,8 +240,8 @@ Partial Public Class Form1
 				If vehdir = "" Then
 					If InStr(tmps(i), onlv) > 0 Then fnd = True
 				End If
-				If CInt(fnd) = True Then
-					If CInt(CheckBox23.Checked) = 0 Then
+				If fnd = True Then
+					If CheckBox23.Checked = False Then
 						' Keeps everything before 'waypoints and the leaveWaypoints list up to its
 						' first "]".
 						j = InStr(LCase(tmps(i)), "'waypoints")
@@ -255,13 +255,13 @@ Partial Public Class Form1
 						tmps(i) = upd & "waypoints':" & s3 & "," & s2
 						' What followed the old entry decides the closing: "," when more entries
 						' follow, "]" when it was last.
-						If CInt(Trim(s).EndsWith(",")) = True Then
+						If Trim(s).EndsWith(",") = True Then
 							s = ","
 						Else
 							s = "]"
 						End If
 						s3 = "}"
-						If CInt(chk_spawn(onlv)) = True Then If InStr(s2, "spawn") = 0 Then s3 = ",'spawnAtEntry': True}"
+						If chk_spawn(onlv) = True Then If InStr(s2, "spawn") = 0 Then s3 = ",'spawnAtEntry': True}"
 						s3 = s3 & s
 						tmps(i) = tmps(i) & s3
 					Else 'std-rev
@@ -271,7 +271,7 @@ Partial Public Class Form1
 						j = InStr(s2, "]")
 						If j = 0 Then log_("apply_vehic error") : Exit Sub
 						s2 = Mid(s2, j + 1)
-						If CInt(chk_spawn(upd)) = True Then
+						If chk_spawn(upd) = True Then
 							If InStr(s2, "spawn") = 0 Then s2 = ",'spawnAtEntry': True" & s2
 						Else
 							If InStr(s2, "spawn") > 0 Then s2 = Mid(s2, InStr(s2, "}"))
@@ -302,8 +302,7 @@ L0:
 		Resume Next
 	End Sub
 	Function chk_spawn(s As String) As Boolean
-		' A checked box converts to -1 in VB.
-		If CInt(CheckBox22.Checked) = -1 Then
+		If CheckBox22.Checked = True Then
 			chk_spawn = True
 			If InStr(s, "Bag") > 0 Or InStr(s, "Lo") > 0 Then chk_spawn = False
 		Else
@@ -399,7 +398,7 @@ L0:
 	Sub btn4(k As Boolean)
 		Button4.FlatStyle = FlatStyle.Flat
 		Button4.Enabled = k
-		If CInt(k) Then
+		If k Then
 			' Orange marks the button as enabled.
 			Button4.BackColor = Color.Orange
 			Button4.ForeColor = SystemColors.ControlText
@@ -432,7 +431,7 @@ L0:
 	Sub get_list3(aa As Boolean)
 		On Error Resume Next
 		Dim ta As Boolean
-		If CInt(aa) Then
+		If aa Then
 			strtpos = 1
 			lv1.Items.Clear()
 			If ListBox3.SelectedIndex < 0 Then Exit Sub
@@ -449,7 +448,7 @@ L0:
 			CheckBox14.Checked = False : dat = ""
 			ta = parse(curf)
 			' A True result from parse or an empty dat stops loading.
-			If CInt(ta) = -1 Or dat = "" Then no_data() : Exit Sub
+			If ta = True Or dat = "" Then no_data() : Exit Sub
 			Cursor.Current = Cursors.WaitCursor
 			get_objects(True)
 			' Zoom is recorded before the taxiways and parking are plotted.

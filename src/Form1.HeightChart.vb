@@ -150,7 +150,7 @@ Partial Public Class Form1
                 If InStr(mm.Tag, "@") > 0 And tabs = 0 Then
                     mm.ToolTipMode = MarkerTooltipMode.OnMouseOver
                 Else
-                    If CheckBox13.Checked = 0 Or kk = 0 Then
+                    If CheckBox13.Checked = False Or kk = False Then
                         mm.ToolTipMode = MarkerTooltipMode.Never
                     Else
                         mm.ToolTipMode = MarkerTooltipMode.OnMouseOver
@@ -393,7 +393,7 @@ Partial Public Class Form1
         arrow = False
         ed = False
         Panel6.Visible = False
-        update_map(0)
+        update_map(False)
     End Sub
 
 
@@ -523,7 +523,7 @@ Partial Public Class Form1
 
     Private Sub CheckBox1_MouseUp_1(sender As Object, e As MouseEventArgs) Handles CheckBox1.MouseUp
 
-        update_map(0)
+        update_map(False)
         plot_tmp(2)
     End Sub
 

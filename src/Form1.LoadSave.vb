@@ -69,7 +69,7 @@ v8:
         If vz = 0 Then
             TextBox7.Text = "" : TextBox12.Text = ""
             ' When nothing is found, the map zooms out unless CheckBox14 keeps the view.
-            If CheckBox14.Checked = 0 Then GMapControl1.Zoom = 14
+            If CheckBox14.Checked = False Then GMapControl1.Zoom = 14
             MsgBox("No map data.Tick Show Parking")
         End If
         ' vz -1 converts to True and 0 to False.
@@ -172,7 +172,7 @@ v5:     get_pax()
 
         If Not overlayK Is Nothing Then
             overlayK.Polygons.Add(p1)
-            If CheckBox1.Checked = -1 Then
+            If CheckBox1.Checked = True Then
                 ' The red inner circle is half the outer radius, for example 25 gives 12.5.
                 p1 = CreateCirclePolygon(New PointLatLng(dec_(curpy), dec_(curpx)), mxw * 0.5, Color.FromArgb(255, 100, 100), 60)
                 overlayK.Polygons.Add(p1)
@@ -187,7 +187,7 @@ v5:     get_pax()
 
         If aa = True Then
             ' When CheckBox14 is ticked, the current view is kept and not recentred.
-            If CheckBox14.Checked = 0 Then
+            If CheckBox14.Checked = False Then
                 GMapControl1.Position = New PointLatLng(cury, curx)
                 If walk = -1 Then GMapControl1.Zoom = 18
             End If
@@ -359,7 +359,7 @@ v:      MsgBox(ErrorToString())
         Panel7.Top = Panel6.Top
         Panel10.Left = 6 : Panel9.Left = Panel10.Left : Panel10.Top = Panel9.Top
         Panel11.Left = 6 : Panel11.Top = Panel10.Top
-        Panel10.Visible = 0 : Panel11.Visible = 0
+        Panel10.Visible = False : Panel11.Visible = False
         Panel7.Top = Panel6.Top
         GMapControl1.Left = Panel9.Left + Panel9.Width + 6
         GMapControl1.Top = Panel9.Top
@@ -482,11 +482,11 @@ v:      MsgBox(ErrorToString())
         ' True means rotation mode with the arrow buttons shown. False means height mode and hides
         ' them.
         If k = -1 Then
-            Button4.Text = "Apply Rotation" : btn4(False) : Label9.Visible = 0
+            Button4.Text = "Apply Rotation" : btn4(False) : Label9.Visible = False
 
 
         Else
-            Button4.Text = "Apply Height" : Label9.Visible = -1
+            Button4.Text = "Apply Height" : Label9.Visible = True
 
         End If
         Button7.Visible = k : Button6.Visible = k

@@ -149,7 +149,7 @@ noopenn:
                 .PictureBox1.Image = SystemIcons.Information.ToBitmap()
                 .Label1.Text = $"Duplicate keys found In {get_line(1)} :{vbCrLf}{String.Join(vbCrLf, d)}"
                 .ShowDialog()
-                If .CheckBox1.Checked = -1 Then msg(2) = 1 ' don't show again
+                If .CheckBox1.Checked = True Then msg(2) = 1 ' don't show again
             End With
         End If
 
@@ -298,7 +298,7 @@ noopenn:
         Return GMap.NET.MapProviders.GMapProviders.EmptyProvider.Projection.GetDistance(a, b)
     End Function
     Public Sub mouse_up()
-        If Panel6.Visible = -1 Or Panel7.Visible = -1 Then Exit Sub
+        If Panel6.Visible = True Or Panel7.Visible = True Then Exit Sub
         If tabs <> 2 Then Exit Sub
         If tabch Then Exit Sub
         remove_circle()
@@ -337,7 +337,7 @@ noopenn:
         Dim tst As String = ""
         ' Tags starting with "£" are vehicle items and are placed by plonk_vhc_item instead, but
         ' only while Panel6 is hidden.
-        If s1.Substring(0, 1) = "£" And Panel6.Visible = 0 Then
+        If s1.Substring(0, 1) = "£" And Panel6.Visible = False Then
             plonk_vhc_item(s1, lat, lng)
             Exit Function
         End If
@@ -376,7 +376,7 @@ noopenn:
         If InStr(s1, "push") > 0 Then rst = get_previous(Replace(s1, " = ", ""))
         ' "approachpos " with a trailing space is the unnumbered key. Only numbered approach
         ' points get a recomputed angle, and only when CheckBox15 is ticked.
-        If InStr(s1, "approach") > 0 And InStr(s1, "approachpos ") = 0 And CheckBox15.Checked = -1 Then
+        If InStr(s1, "approach") > 0 And InStr(s1, "approachpos ") = 0 And CheckBox15.Checked = True Then
             old_angle = dec_(get_new_angle(0, s1, TextBox4.Text))
         End If
         For i = 0 To UBound(ss)
@@ -422,7 +422,7 @@ noopenn:
         Next
         ' After a pushback approach point moves, the previous point's heading is recomputed so
         ' that it faces the moved point.
-        If InStr(rst, "push") > 0 And InStr(rst, "approach") > 0 And CheckBox15.Checked = -1 And rst <> "" Then
+        If InStr(rst, "push") > 0 And InStr(rst, "approach") > 0 And CheckBox15.Checked = True And rst <> "" Then
             st = InStr(gapa(curgap), rst & " =")
             s3 = get_line(st)
             g = Split(s3, " ")

@@ -22,7 +22,7 @@ Partial Public Class Form1
             s = InStr(z, w)
             ' With CheckBox16 unchecked, sections that lack the term are skipped. With it checked,
             ' every section goes through so that those lacking the term can be listed.
-            If s = 0 And CheckBox16.Checked = 0 Then Continue For
+            If s = 0 And CheckBox16.Checked = False Then Continue For
             y = ""
             ' The section's first line is its header. Without a line feed, y stays empty and the
             ' rows get a blank gate name.

@@ -55,8 +55,7 @@ err_:
         Dim v As String
         Dim m As Integer
 
-        ' True converts to -1 in VB, so this tests whether Panel10 is showing.
-        If Panel10.Visible = -1 Then
+        If Panel10.Visible = True Then
             m = MsgBox("Exit Edit?", MsgBoxStyle.YesNo)
             If m <> vbYes Then Exit Sub
             exit_edit(True)
@@ -459,9 +458,9 @@ ee:
 
         vha = New Byte(20) {} : vhl = New Byte(20) {}
         parse_gate()
-        ' Checked = -1 is True. In preview mode only Button29 is shown, and editing does not
+        ' In preview mode only Button29 is shown, and editing does not
         ' start.
-        If CheckBox19.Checked = -1 Then
+        If CheckBox19.Checked = True Then
             Button29.Visible = True
         Else
             launch_edit()
