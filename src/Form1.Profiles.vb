@@ -458,8 +458,7 @@ ee:
 
         vha = New Byte(20) {} : vhl = New Byte(20) {}
         parse_gate()
-        ' In preview mode only Button29 is shown, and editing does not
-        ' start.
+        ' In preview mode only Button29 is shown, and editing does not start.
         If CheckBox19.Checked = True Then
             Button29.Visible = True
         Else

@@ -248,7 +248,7 @@ Partial Public Class Form1
         End If
 
         For a = 2 To 5
-            If a > 1 Then ch = a
+            ch = a
             pos = "jetway_bridge" & ch & "_pos"
             b = InStr(gapa(curgap), pos, CompareMethod.Binary)
             If b > 0 Then
